@@ -159,7 +159,7 @@ Partial Public Class FeuilleDessin
         ' le PasAngulaire est calculé de sorte que l'on est sûr de balayer tout le rayon.
         For i = 0 To UBound(Pts)
             Angle = Lps.u0 + i * PasAngulaire
-            Pt = Lps.PointL(Angle)
+            Pt = Lps.Pointu(Angle)
             With Pts(i)
                 ' Sheet to screen: x is shifted by DécalX and y is mirrored against DécalY,
                 ' because screen Y grows downward. With DécalY 100, y 20 and Echelle 2, the point
@@ -176,7 +176,7 @@ Partial Public Class FeuilleDessin
             End If
         Next
         ' le point u1 pour être sûr de ne pas avoir de solutions au lieu de 0
-        Pt = Lps.PointL(Lps.u1)
+        Pt = Lps.Pointu(Lps.u1)
         With Pts(UBound(Pts))
             .X = (DécalX + Pt.X) * Echelle
             .Y = (DécalY - Pt.Y) * Echelle

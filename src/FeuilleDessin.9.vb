@@ -102,11 +102,11 @@ Partial Public Class FeuilleDessin
                     Dim NewP1 As Po1 = NewD.PointU(Up)
                     C0.Ajouter(NewP1.Coor)
                     For N = CType(Int(Up) + 2, Integer) To NewD.Longueur
-                        C0.Ajouter(NewD.Cpoint(N))
+                        C0.Ajouter(NewD.Indice(N))
                     Next
                 Else
                     For N = 1 To CType(Int(Up) + 1, Integer)
-                        C0.Ajouter(NewD.Cpoint(N))
+                        C0.Ajouter(NewD.Indice(N))
                     Next
                     Dim NewP1 As Po1 = NewD.PointU(Up)
                     C0.Ajouter(NewP1.Coor)
