@@ -411,8 +411,8 @@ Partial Public Class FeuilleDessin
         Dim Loupe As New Po1
         Dim StyleCroix As New Pen(Pt.Couleur)
         ' Points with X or Y not above 0, or beyond the picture box once scaled by Echelle, are
-        ' not drawn.
-        If Pt.Y * Echelle > Me.PictureBox1.Height Then Exit Sub
+        ' not drawn. Screen Y runs down from DécalY, as in y1 below.
+        If (DécalY - Pt.Y) * Echelle > Me.PictureBox1.Height Then Exit Sub
         If Pt.Y <= 0 Then Exit Sub
         If Pt.X * Echelle > Me.PictureBox1.Width Then Exit Sub
         If Pt.X <= 0 Then Exit Sub
