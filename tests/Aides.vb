@@ -11,10 +11,7 @@ Module Aides
     ''' Sans liste enregistrée, comme au premier démarrage, puis Fmr montré comme par Main.
     ''' </summary>
     Function Démarrer() As FeuilleMère
-        Try
-            DeleteSetting(NomApplication)
-        Catch
-        End Try
+        Effacer()
         Module1.NbrRécents = 0
         ReDim Module1.FichiersRécents(0)
         Module1.Cadrillage = 0
@@ -25,6 +22,13 @@ Module Aides
         Return Fmr
     End Function
 
+    Sub Effacer()
+        Try
+            DeleteSetting(NomApplication)
+        Catch
+        End Try
+    End Sub
+
     Sub Arrêter()
         For Each F As Form In Fmr.MdiChildren
             F.Dispose()
@@ -32,6 +36,17 @@ Module Aides
         Fmr.Dispose()
         Application.DoEvents()
     End Sub
+
+    ''' <summary>
+    ''' Chemin d'une copie de Démo.cao nommée Nom, dans un dossier d'essai.
+    ''' </summary>
+    Function Essai(ByVal Nom As String) As String
+        Dim Dossier As String = IO.Path.Combine(IO.Path.GetTempPath(), "dessin-essais")
+        Dim Chemin As String = IO.Path.Combine(Dossier, Nom & ".cao")
+        IO.Directory.CreateDirectory(Dossier)
+        IO.File.Copy(IO.Path.Combine(Microsoft.VisualBasic.Compatibility.VB6.GetPath(), "Démo.cao"), Chemin, True)
+        Return Chemin
+    End Function
 
     Function Nouveau() As FeuilleDessin
         Démarrer()
@@ -52,6 +67,17 @@ Module Aides
 
     Function Champ(ByVal Objet As Object, ByVal Nom As String) As Object
         Return Objet.GetType.GetField(Nom, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Objet)
+    End Function
+
+    Sub Fixer(ByVal Objet As Object, ByVal Nom As String, ByVal Valeur As Object)
+        Objet.GetType.GetField(Nom, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(Objet, Valeur)
+    End Sub
+
+    ''' <summary>
+    ''' Texte d'une boîte de message de Mono.
+    ''' </summary>
+    Function Message(ByVal Boîte As Form) As String
+        Return Champ(Boîte, "msgbox_text")
     End Function
 
     Sub Bouton(ByVal Barre As ToolBar, ByVal Btn As ToolBarButton)
@@ -80,14 +106,54 @@ Module Aides
     End Sub
 
     ''' <summary>
-    ''' Dès qu'une fenêtre modale s'ouvre, Réponse la reçoit sur le fil de l'interface.
+    ''' Lance Module1.Main tel quel ; Action s'exécute dans la boucle de FeuilleMère montrée, qui
+    ''' est ensuite fermée en répondant Oui à la confirmation.
+    ''' </summary>
+    Sub Lancer(ByVal Action As Action)
+        Dim Erreur As Exception = Nothing
+        Dim T As New Timer
+        T.Interval = 50
+        AddHandler T.Tick, Sub()
+                               If Fmr Is Nothing OrElse Not Fmr.Visible Then Exit Sub
+                               T.Stop()
+                               T.Dispose()
+                               Try
+                                   Action()
+                               Catch Ex As Exception
+                                   Erreur = Ex
+                               End Try
+                               QuandModale(Sub(M) Répondre(M, "Yes"))
+                               Fmr.Close()
+                           End Sub
+        Fmr = Nothing
+        T.Start()
+        Module1.Main()
+        If Erreur IsNot Nothing Then Throw New Exception(Erreur.Message, Erreur)
+    End Sub
+
+    ''' <summary>
+    ''' Clique le bouton de la boîte qui porte ce texte.
+    ''' </summary>
+    Sub Répondre(ByVal Boîte As Form, ByVal Texte As String)
+        For Each C As Control In Boîte.Controls
+            If TypeOf C Is Button AndAlso C.Text = Texte Then CType(C, Button).PerformClick() : Exit Sub
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Dès qu'une fenêtre modale s'ouvre, hors de celles déjà ouvertes, Réponse la reçoit sur le fil
+    ''' de l'interface.
     ''' </summary>
     Sub QuandModale(ByVal Réponse As Action(Of Form))
+        Dim Déjà As New List(Of Form)
+        For Each F As Form In Application.OpenForms
+            Déjà.Add(F)
+        Next
         Dim T As New Timer
         T.Interval = 50
         AddHandler T.Tick, Sub()
                                For Each F As Form In Application.OpenForms
-                                   If F.Modal And F.Visible Then
+                                   If F.Modal And F.Visible And Not Déjà.Contains(F) Then
                                        T.Stop()
                                        T.Dispose()
                                        Réponse(F)
@@ -96,5 +162,19 @@ Module Aides
                                Next
                            End Sub
         T.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Répond à la boîte d'ouverture ou d'enregistrement : tape le nom du fichier, puis clique son
+    ''' bouton d'acceptation ; Après s'exécute ensuite, la boîte encore ouverte.
+    ''' </summary>
+    Sub QuandFichier(ByVal Chemin As String, Optional ByVal Après As Action = Nothing)
+        QuandModale(Sub(D)
+                        For Each C As Control In D.Controls
+                            If C.GetType Is GetType(ComboBox) AndAlso CType(C, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then C.Text = Chemin
+                        Next
+                        CType(D.AcceptButton, Button).PerformClick()
+                        If Après IsNot Nothing Then Après()
+                    End Sub)
     End Sub
 End Module
