@@ -275,7 +275,7 @@ Partial Public Class FeuilleDessin
             Case "Effacer"
                 BarreEtat.Panels(0).Text = "EFFACER"
                 Me.PictureBox1.ContextMenu = Me.MenuEffacer
-            Case "Déxoder"
+            Case "Décoder"
                 BarreEtat.Panels(0).Text = "DECODER"
         End Select
     End Sub
