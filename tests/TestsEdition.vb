@@ -288,6 +288,47 @@ Public Class TestsEdition
         End Try
     End Sub
 
+    ''' <summary>
+    ''' L'imprimante par défaut est la file PDF de CUPS que .ci/run installe : le PDF arrive dans
+    ''' le dossier PDF de l'utilisateur et doit tenir le texte du dessin.
+    ''' </summary>
+    <Fact>
+    Sub Imprimer_EnvoieLeDessinÀLImprimante()
+        Dim Dossier As String = ""
+        For Each Ligne As String In IO.File.ReadAllLines("/etc/passwd")
+            If Ligne.StartsWith(Environment.UserName & ":") Then Dossier = IO.Path.Combine(Ligne.Split(":"c)(5), "PDF")
+        Next
+        Dim Avant As Date = Now.AddSeconds(-1)
+        Dim F As FeuilleDessin = Nouveau()
+        Try
+            Bouton(F.BarreOutils, F.MenuTexte)
+            F.TextBox1.Text = "Essai impression"
+            Cliquer(F, 100, 100)
+            QuandModale(Sub(D) CType(D.AcceptButton, Button).PerformClick())
+            Bouton(F.Marge, F.BoutonImprimer)
+            Assert.Equal("IMPRESSION", F.BarreEtat.Panels(0).Text)
+            ' Les valeurs de l'écran reviennent après l'impression.
+            Assert.Equal(F.PictureBox1.Width / 297, F.Echelle)
+        Finally
+            Arrêter()
+        End Try
+        Dim Texte As String = ""
+        Dim Fin As Date = Now.AddSeconds(30)
+        While Not Texte.Contains("ESSAI IMPRESSION") And Now < Fin
+            Threading.Thread.Sleep(500)
+            If IO.Directory.Exists(Dossier) Then
+                For Each Pdf As String In IO.Directory.GetFiles(Dossier, "*.pdf")
+                    If IO.File.GetLastWriteTime(Pdf) > Avant Then
+                        Dim Lecteur As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                        Texte &= Lecteur.StandardOutput.ReadToEnd()
+                        Lecteur.WaitForExit()
+                    End If
+                Next
+            End If
+        End While
+        Assert.Contains("ESSAI IMPRESSION", Texte)
+    End Sub
+
     <Fact>
     Sub Loupe_ApparaîtSeDéplaceGrossitEtAgit()
         Dim F As FeuilleDessin = Nouveau()
