@@ -55,6 +55,29 @@ Module Aides
         Return Fds
     End Function
 
+    Function Drt(ByVal X0 As Double, ByVal Y0 As Double, ByVal X1 As Double, ByVal Y1 As Double) As ModuleGéométrie.Droite
+        Drt.Pt0 = New ModuleGéométrie.Po1(X0, Y0) : Drt.Pt1 = New ModuleGéométrie.Po1(X1, Y1) : Drt.u0 = 0 : Drt.u1 = 1
+    End Function
+
+    Function Crc(ByVal X As Double, ByVal Y As Double, ByVal R As Double) As ModuleGéométrie.Cercle
+        Crc.Centre = New ModuleGéométrie.Po1(X, Y) : Crc.Rayon = R : Crc.u0 = 0 : Crc.u1 = 2 * Math.PI
+    End Function
+
+    ''' <summary>
+    ''' Courbe passant par les points (X, Y) donnés à la suite.
+    ''' </summary>
+    Function Crb(ByVal ParamArray XY() As Double) As ModuleGéométrie.Courbe
+        Dim Lieu As New Collection
+        For I As Integer = 0 To UBound(XY) Step 2
+            Lieu.Add(New ModuleGéométrie.Coordonnées(XY(I), XY(I + 1)))
+        Next
+        Crb.Parcours = Lieu
+    End Function
+
+    Function Dernier(ByVal C As Collection) As Object
+        Return C(C.Count)
+    End Function
+
     Function Invoquer(ByVal Objet As Object, ByVal Nom As String, ByVal ParamArray Arguments() As Object) As Object
         Dim T As Type = Objet.GetType
         Dim M As MethodInfo = Nothing

@@ -5,18 +5,6 @@ Imports DESSIN.ModuleGéométrie
 ''' </summary>
 Public Class TestsEdition
 
-    Private Shared Function Drt(ByVal X0 As Double, ByVal Y0 As Double, ByVal X1 As Double, ByVal Y1 As Double) As Droite
-        Drt.Pt0 = New Po1(X0, Y0) : Drt.Pt1 = New Po1(X1, Y1) : Drt.u0 = 0 : Drt.u1 = 1
-    End Function
-
-    Private Shared Function Crc(ByVal X As Double, ByVal Y As Double, ByVal R As Double) As Cercle
-        Crc.Centre = New Po1(X, Y) : Crc.Rayon = R : Crc.u0 = 0 : Crc.u1 = 2 * Math.PI
-    End Function
-
-    Private Shared Function Dernier(ByVal C As Collection) As Object
-        Return C(C.Count)
-    End Function
-
     <Fact>
     Sub Limiter_DroiteCourbeCercleEllipse()
         Dim F As FeuilleDessin = Nouveau()
@@ -29,12 +17,7 @@ Public Class TestsEdition
             E.Centre = New Po1(200, 160) : E.Rayon = 30 : E.Rapport = 0.5 : E.u1 = 2 * Math.PI
             F.Ellipses.Add(E)
             F.Droites.Add(Drt(200, 130, 200, 190))
-            Dim Lieu As New Collection
-            For Each X As Double In New Double() {20, 60, 100, 140}
-                Lieu.Add(New Coordonnées(X, 170 + (X Mod 80) / 4))
-            Next
-            Dim C As Courbe
-            C.Parcours = Lieu
+            Dim C As Courbe = Crb(20, 175, 60, 185, 100, 175, 140, 185)
             F.Courbes.Add(C)
             Bouton(F.Marge, F.BoutonLimiter)
             Assert.Equal("LIMITER", F.BarreEtat.Panels(0).Text)

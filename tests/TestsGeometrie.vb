@@ -5,24 +5,8 @@ Imports DESSIN.ModuleGéométrie
 ''' </summary>
 Public Class TestsGeometrie
 
-    Private Shared Function Drt(ByVal X0 As Double, ByVal Y0 As Double, ByVal X1 As Double, ByVal Y1 As Double) As Droite
-        Drt.Pt0 = New Po1(X0, Y0) : Drt.Pt1 = New Po1(X1, Y1) : Drt.u0 = 0 : Drt.u1 = 1
-    End Function
-
-    Private Shared Function Crc(ByVal X As Double, ByVal Y As Double, ByVal R As Double) As Cercle
-        Crc.Centre = New Po1(X, Y) : Crc.Rayon = R : Crc.u0 = 0 : Crc.u1 = 2 * Math.PI
-    End Function
-
     Private Shared Function Lps(ByVal Orientation As Double) As Ellipse
         Lps.Rayon = 10 : Lps.Rapport = 0.5 : Lps.Orientation = Orientation : Lps.u1 = 2 * Math.PI
-    End Function
-
-    Private Shared Function Crb(ByVal ParamArray XY() As Double) As Courbe
-        Dim Lieu As New Collection
-        For I As Integer = 0 To UBound(XY) Step 2
-            Lieu.Add(New Coordonnées(XY(I), XY(I + 1)))
-        Next
-        Crb.Parcours = Lieu
     End Function
 
     Private Shared Sub Égal(ByVal X As Double, ByVal Y As Double, ByVal P As Po1, Optional ByVal Chiffres As Integer = 9)
