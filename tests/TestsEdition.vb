@@ -17,6 +17,8 @@ Public Class TestsEdition
             E.Centre = New Po1(200, 160) : E.Rayon = 30 : E.Rapport = 0.5 : E.u1 = 2 * Math.PI
             F.Ellipses.Add(E)
             F.Droites.Add(Drt(200, 130, 200, 190))
+            F.Cercles.Add(Crc(260, 40, 15))
+            F.Droites.Add(Drt(260, 10, 260, 70))
             Dim C As Courbe = Crb(20, 175, 60, 185, 100, 175, 140, 185)
             F.Courbes.Add(C)
             Bouton(F.Marge, F.BoutonLimiter)
@@ -31,6 +33,9 @@ Public Class TestsEdition
             Cliquer(F, 220.5, 100) : Cliquer(F, 200.5, 119) : Cliquer(F, 200.5, 81)
             Dim A As Cercle = Dernier(F.Cercles)
             Assert.Equal(3 * Math.PI / 2, A.u0, 6) : Assert.Equal(5 * Math.PI / 2, A.u1, 6)
+            Cliquer(F, 244.5, 40) : Cliquer(F, 260.5, 54) : Cliquer(F, 260.5, 26)
+            A = Dernier(F.Cercles)
+            Assert.Equal(Math.PI / 2, A.u0, 6) : Assert.Equal(3 * Math.PI / 2, A.u1, 6)
             Cliquer(F, 230.5, 160) : Cliquer(F, 200.5, 174) : Cliquer(F, 200.5, 146)
             Dim L As Ellipse = Dernier(F.Ellipses)
             Assert.Equal(3 * Math.PI / 2, L.u0, 2) : Assert.Equal(5 * Math.PI / 2, L.u1, 2)
@@ -39,7 +44,7 @@ Public Class TestsEdition
             Dim Coupée As Courbe = Dernier(F.Courbes)
             Assert.Equal(C.Indice(1).X, Coupée.Indice(1).X)
             Assert.Equal(70.0, Coupée.Indice(Coupée.Longueur).X, 1)
-            Assert.Equal(4, F.Plans.Count)
+            Assert.Equal(5, F.Plans.Count)
         Finally
             Arrêter()
         End Try
@@ -51,6 +56,8 @@ Public Class TestsEdition
         Try
             F.Droites.Add(Drt(40, 60, 120, 60))
             F.Droites.Add(Drt(40, 140, 40, 60))
+            F.Droites.Add(Drt(100, 160, 180, 160))
+            F.Droites.Add(Drt(180, 160, 180, 200))
             Bouton(F.Marge, F.BoutonRaccorder)
             Assert.Equal("Rayon", F.BarreEtat.Panels(0).Text)
             F.TextBox1.Text = "15"
@@ -58,10 +65,15 @@ Public Class TestsEdition
             Dim A As Cercle = F.Cercles(1)
             Assert.Equal(55.0, A.Centre.X, 9) : Assert.Equal(75.0, A.Centre.Y, 9) : Assert.Equal(15.0, A.Rayon)
             Assert.Equal(Math.PI, A.u0, 9) : Assert.Equal(3 * Math.PI / 2, A.u1, 9)
-            Dim H As Droite = F.Droites(1)
-            Dim V As Droite = F.Droites(2)
+            Dim H As Droite = F.Droites(3)
+            Dim V As Droite = F.Droites(4)
             Assert.Equal(55.0, H.Origine.X, 9) : Assert.Equal(120.0, H.Extrémité.X, 9)
             Assert.Equal(75.0, V.Extrémité.Y, 9) : Assert.Equal(140.0, V.Origine.Y, 9)
+            ' Un arc qui passe l'angle nul est pris de -π/2 à 0, le plus court.
+            Cliquer(F, 140, 160.5) : Cliquer(F, 179.5, 180)
+            A = F.Cercles(2)
+            Assert.Equal(165.0, A.Centre.X, 9) : Assert.Equal(175.0, A.Centre.Y, 9)
+            Assert.Equal(-Math.PI / 2, A.u0, 9) : Assert.Equal(0.0, A.u1, 9)
         Finally
             Arrêter()
         End Try
@@ -94,6 +106,8 @@ Public Class TestsEdition
         Try
             F.Points.Add(New Po1(100, 100))
             F.Droites.Add(Drt(110, 100, 130, 100))
+            Dim Arc As Cercle = Crc(100, 100, 50) : Arc.u1 = Math.PI / 2
+            F.Cercles.Add(Arc)
             Bouton(F.Marge, F.BoutonRotation)
             Assert.Equal("Angle", F.BarreEtat.Panels(0).Text)
             Cliquer(F, 100.5, 100.5)
@@ -108,6 +122,13 @@ Public Class TestsEdition
             Assert.Equal(2, F.Droites.Count)
             D = F.Droites(2)
             Assert.Equal(90.0, D.Pt0.X, 9) : Assert.Equal(70.0, D.Pt1.X, 9) : Assert.Equal(100.0, D.Pt1.Y, 9)
+            ' Un arc tourne avec ses bornes.
+            F.MnuSansCopie.PerformClick()
+            F.TextBox1.Text = "90"
+            Cliquer(F, 100 + 50 * Math.Cos(0.3), 100 + 50 * Math.Sin(0.3))
+            Dim A As Cercle = F.Cercles(1)
+            Assert.Equal(100.0, A.Centre.X, 9) : Assert.Equal(100.0, A.Centre.Y, 9)
+            Assert.Equal(Math.PI / 2, A.u0, 9) : Assert.Equal(Math.PI, A.u1, 9)
         Finally
             Arrêter()
         End Try

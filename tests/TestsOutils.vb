@@ -96,6 +96,7 @@ Public Class TestsOutils
         Try
             F.Points.Add(New Po1(50, 50))
             F.Points.Add(New Po1(100, 150))
+            F.Points.Add(New Po1(150, 20))
             F.Droites.Add(Drt(20, 100, 120, 100))
             F.Droites.Add(Drt(20, 20, 20, 120))
             F.Cercles.Add(Crc(200, 60, 10))
@@ -144,6 +145,12 @@ Public Class TestsOutils
             Saisir(F, F.TextBox1.Text)
             D = Dernier(F.Droites)
             Assert.Equal(70.0, D.Pt0.Y, 9)
+            ' Parallèle par un point : la distance proposée est la sienne.
+            Cliquer(F, 60, 100.5) : Cliquer(F, 50.5, 50.5)
+            Assert.Equal("50", F.TextBox1.Text)
+            Saisir(F, F.TextBox1.Text)
+            D = Dernier(F.Droites)
+            Assert.Equal(50.0, D.Pt1.Y, 9)
             F.MnuDroitePerpendiculaire.PerformClick()
             Cliquer(F, 30, 100.5) : Cliquer(F, 50.5, 50.5)
             D = Dernier(F.Droites)
@@ -156,12 +163,12 @@ Public Class TestsOutils
             Assert.Equal(D.Pt1.X - D.Pt0.X, D.Pt1.Y - D.Pt0.Y, 9)
             Assert.True(D.Pt1.X > 20)
             F.MnuDroiteMédiatrice.PerformClick()
-            Cliquer(F, 20.5, 50)
+            Cliquer(F, 20.5, 80)
             D = Dernier(F.Droites)
             Assert.Equal(70.0, D.Pointu(0.5).Y, 9) : Assert.Equal(D.Pt0.Y, D.Pt1.Y, 9)
-            N += 5 : Assert.Equal(N, F.Droites.Count)
+            N += 6 : Assert.Equal(N, F.Droites.Count)
 
-            ' Tangentes : deux cercles égaux, puis un cercle et un point.
+            ' Tangentes : deux cercles égaux, un cercle et un point, deux points.
             F.MnuDroiteTangente.PerformClick()
             Cliquer(F, 200, 70.5) : Cliquer(F, 250, 70.5)
             D = Dernier(F.Droites)
@@ -170,7 +177,10 @@ Public Class TestsOutils
             D = Dernier(F.Droites)
             Assert.Equal(10.0, DistPD(New Po1(200, 60), D), 6)
             Assert.Equal(100.0, D.Pt1.X)
-            N += 2 : Assert.Equal(N, F.Droites.Count)
+            Cliquer(F, 50.5, 50.5) : Cliquer(F, 150.5, 20.5)
+            D = Dernier(F.Droites)
+            Assert.Equal(50.0, D.Pt0.X) : Assert.Equal(20.0, D.Pt1.Y)
+            N += 3 : Assert.Equal(N, F.Droites.Count)
         Finally
             Arrêter()
         End Try
