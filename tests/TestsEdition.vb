@@ -243,7 +243,7 @@ Public Class TestsEdition
                         End Sub)
             Cliquer(F, 50.5, 50.5)
             Assert.Contains("POINT n°1 (sur 1)", Rapport)
-            Assert.Contains("X = 50", Rapport)
+            Assert.Contains(vbLf & "     X = 50" & vbLf, Rapport)
             Invoquer(F, "OnKeyDown", New KeyEventArgs(Keys.D Or Keys.Control))
             Assert.False(F.BoutonDécoder.Visible)
         Finally

@@ -90,6 +90,29 @@ Public Class TestsOutils
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Un point du haut de la feuille est dessiné, à sa place sur l'écran.
+    ''' </summary>
+    <Fact>
+    Sub Point_DessinéEnHautDeLaFeuille()
+        Dim F As FeuilleDessin = Nouveau()
+        Try
+            Dim P As New Po1(100, 200) : P.Couleur = Color.Black
+            F.Points.Add(P)
+            Dim Image As New Bitmap(F.PictureBox1.Width, F.PictureBox1.Height)
+            F.PictureBox1.DrawToBitmap(Image, New Rectangle(0, 0, Image.Width, Image.Height))
+            Dim X As Integer = CInt((Champ(F, "DécalX") + 100) * F.Echelle)
+            Dim Y As Integer = CInt((Champ(F, "DécalY") - 200) * F.Echelle)
+            Dim Sombre As Boolean = False
+            For I As Integer = -1 To 1
+                If Image.GetPixel(X + 2, Y + I).GetBrightness < 0.5 Then Sombre = True
+            Next
+            Assert.True(Sombre)
+        Finally
+            Arrêter()
+        End Try
+    End Sub
+
     <Fact>
     Sub Droite_ChaqueMéthode()
         Dim F As FeuilleDessin = Nouveau()
