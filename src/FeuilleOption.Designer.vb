@@ -227,9 +227,7 @@ Partial Class FeuilleOption
         '
         'FeuilleOption
         '
-        Me.AcceptButton = Me.BoutonOK
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.CancelButton = Me.BoutonAnnuler
         Me.ClientSize = New System.Drawing.Size(296, 400)
         Me.Controls.Add(Me.RadioButton1)
         Me.Controls.Add(Me.RadioButton2)
