@@ -103,7 +103,37 @@ Public Class FeuilleMère
 #End Region
 
 #Region "ACTIONS SUR LE MENU FICHIER"
-    Private Sub MnuFichier_Select(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuFichier.Select
+    ''' <summary>
+    ''' Under Mono the Fichier menu shown, sender, is the MDI-merged copy, whose items take the
+    ''' state of the main window's own items only when the menus are merged. The state that
+    ''' MnuFichier_Select sets on the own items is then copied onto the items shown.
+    ''' </summary>
+    Private Sub MnuFichier_Montrer(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuFichier.Select
+        MnuFichier_Select(sender, e)
+        Montrer(Me.MnuFichier, sender)
+    End Sub
+    ''' <summary>
+    ''' Each copy is found by its MergeOrder, so the drawing window's Enregistrer, which has no
+    ''' original, is skipped. The Récents items all have MergeOrder 0 and keep their order.
+    ''' </summary>
+    Private Sub Montrer(ByVal Originaux As Menu, ByVal Copies As Menu)
+        Dim Original As MenuItem
+        Dim Copie As MenuItem
+        Dim J As Short = 0
+
+        For Each Copie In Copies.MenuItems
+            Original = Originaux.MenuItems.Item(J)
+            If (Original.MergeOrder = Copie.MergeOrder) Then
+                Copie.Text = Original.Text
+                Copie.Enabled = Original.Enabled
+                Copie.Checked = Original.Checked
+                Copie.Visible = Original.Visible
+                Montrer(Original, Copie)
+                J = J + 1
+            End If
+        Next
+    End Sub
+    Private Sub MnuFichier_Select(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim NomFichier As String
         Dim Menu As MenuItem
         Dim J As Short

@@ -310,6 +310,49 @@ Public Class TestsFichier
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Fichier ouvert comme par l'utilisateur : le menu montré est celui de la fenêtre principale,
+    ''' fusionné par Mono avec celui de la feuille de dessin.
+    ''' </summary>
+    Function FichierMontré() As Menu
+        Dim Montré As Menu = Fmr.GetType.GetProperty("ActiveMenu", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Fmr)
+        For Each M As MenuItem In Montré.MenuItems
+            If M.Text = "Fichier" Then M.PerformSelect() : Return M
+        Next
+        Return Nothing
+    End Function
+
+    Function ÉtatDe(ByVal Menu As Menu, ByVal Texte As String) As String
+        For Each M As MenuItem In Menu.MenuItems
+            If M.Text = Texte Then Return Texte & If(M.Enabled, "", " grisé") & If(M.Checked, " coché", "")
+        Next
+        Return Texte & " absent"
+    End Function
+
+    <Fact>
+    Sub MenuFichier_LeMenuMontréSuitLesDessinsEtLesRécents()
+        Dim Plan1 As String = Essai("plan1")
+        Dim Plan2 As String = Essai("plan2")
+        Effacer()
+        SaveSetting(NomApplication, "Récents", "Liste", "2")
+        SaveSetting(NomApplication, "Récents", "Fichier1", Plan1)
+        SaveSetting(NomApplication, "Récents", "Fichier2", Plan2)
+        Lancer(Sub()
+                   Dim Fichier As Menu = FichierMontré()
+                   Dim Récents As Menu = Fichier.MenuItems(4)
+                   Assert.Equal("Dernier|Fermer grisé|plan1|plan2|2", ÉtatDe(Fichier, "Dernier") & "|" & ÉtatDe(Fichier, "Fermer") & "|" & Récents.MenuItems(0).Text & "|" & Récents.MenuItems(1).Text & "|" & Récents.MenuItems.Cast(Of MenuItem).Count(Function(M) M.Visible))
+                   Fmr.MnuFichierNouveau.PerformClick()
+                   Application.DoEvents()
+                   Fichier = FichierMontré()
+                   Assert.Equal("Dernier grisé|Fermer", ÉtatDe(Fichier, "Dernier") & "|" & ÉtatDe(Fichier, "Fermer"))
+                   Fichier.MenuItems(4).MenuItems(1).PerformClick()
+                   Application.DoEvents()
+                   Assert.Equal("plan2", Fmr.ActiveMdiChild.Text)
+                   Récents = FichierMontré().MenuItems(4)
+                   Assert.Equal("plan2 grisé coché|plan1", ÉtatDe(Récents, "plan2") & "|" & ÉtatDe(Récents, "plan1"))
+               End Sub)
+    End Sub
+
     <Fact>
     Sub FermerPuisQuitter_NonGardeLaFenêtrePrincipale()
         Démarrer()
