@@ -42,10 +42,11 @@ Partial Public Class FeuilleDessin
                         If Loupe1.Visible Then
                             Loupe1.Refresh()
                         End If
-                        ' Resetting to (0,0) marks the point as undefined for the next click.
-                        Point1 = New PO1(0, 0)
                     End If
                 End If
+                ' Once both coordinates are set, the point is stored or refused; resetting to (0,0)
+                ' then marks it as undefined for the next click or typed X and Y.
+                If Point1.X <> 0 And Point1.Y <> 0 Then Point1 = New PO1(0, 0)
                 Prépare()
             Case "Droite"
                 DefDroite()

@@ -39,6 +39,8 @@ Public Class TestsOutils
             Cliquer(F, 33, 33)
             P = Dernier(F.Points)
             Près(33, P.X) : Près(33, P.Y)
+            ' Un point à gauche de X = 0 est refusé ; la saisie numérique qui suit repart de X.
+            Cliquer(F, -2, 33)
             F.MnuPointXY.PerformClick()
             Assert.Equal("Abscisse (X)", F.BarreEtat.Panels(0).Text)
             Saisir(F, "44")
@@ -46,6 +48,11 @@ Public Class TestsOutils
             Saisir(F, "55,5")
             P = Dernier(F.Points)
             Assert.Equal(44.0, P.X) : Assert.Equal(55.5, P.Y)
+            ' Le même point tapé de nouveau est refusé, puis le suivant est fait.
+            Saisir(F, "44") : Saisir(F, "55,5")
+            Saisir(F, "160") : Saisir(F, "20")
+            P = Dernier(F.Points)
+            Assert.Equal(160.0, P.X) : Assert.Equal(20.0, P.Y)
             F.MnuPointXclick.PerformClick()
             F.TextBox1.Text = "66"
             Cliquer(F, 10, 77)
@@ -84,7 +91,7 @@ Public Class TestsOutils
             Cliquer(F, 160, 30.5)
             P = Dernier(F.Points)
             Assert.Equal(150.0, P.X) : Assert.Equal(30.0, P.Y)
-            Assert.Equal(12, F.Points.Count)
+            Assert.Equal(13, F.Points.Count)
         Finally
             Arrêter()
         End Try
