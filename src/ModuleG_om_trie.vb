@@ -1344,7 +1344,7 @@ Module ModuleGéométrie
     ''' inside when it is inside. When an offset radius is not positive, the default Cercle is
     ''' returned. A click exactly on a circle leaves that radius unchanged.
     ''' </summary>
-    Public Function CrclTang2CrclR(ByVal Crcl1 As Cercle, ByVal Pcl1 As Po1, ByVal Crcl2 As Cercle, ByVal Pcl2 As Po1, ByVal Ray As Integer) As Cercle
+    Public Function CrclTang2CrclR(ByVal Crcl1 As Cercle, ByVal Pcl1 As Po1, ByVal Crcl2 As Cercle, ByVal Pcl2 As Po1, ByVal Ray As Double) As Cercle
         Dim C1, C2, C3 As Cercle
         C1.Centre = Crcl1.Centre
         C2.Centre = Crcl2.Centre
