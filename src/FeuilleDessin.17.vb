@@ -488,11 +488,11 @@ Partial Public Class FeuilleDessin
         ' The frame and grid are laid out in units of Espace / 297. With Espace 594, one unit is
         ' 2, so the right edge of the frame is at 570.
         PasRéel = Espace / 297
+        Drt.u0 = 0
+        Drt.u1 = 1
+        Drt.Largeur = 1
         ' cartouche
         If Cartouche Then
-            Drt.u0 = 0
-            Drt.u1 = 1
-            Drt.Largeur = 1
             Drt.Couleur = Color.Black
             ' The frame has horizontal rules at 10, 18 and 206 and vertical sides at 1 and 285.
             ' Pt0 and Pt1 are reused, so each assignment below changes only the coordinates that

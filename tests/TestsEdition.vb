@@ -286,6 +286,14 @@ Public Class TestsEdition
             Assert.Equal(10, CInt(Cadrillage))
             Assert.Equal(CByte(9), Champ(F, "TailleDesFlèches"))
             Assert.Equal(20.0F, Champ(F, "Police").Size)
+            ' Sans cartouche, le quadrillage est tracé : la ligne Y = 111 croise ses verticales.
+            Dim Image As New Bitmap(F.PictureBox1.Width, F.PictureBox1.Height)
+            F.PictureBox1.DrawToBitmap(Image, New Rectangle(0, 0, Image.Width, Image.Height))
+            Dim Tracés As Integer = 0
+            For X As Integer = 20 To Image.Width - 20
+                If Image.GetPixel(X, CInt((Champ(F, "DécalY") - 111 * 420 / 297) * F.Echelle)).GetBrightness < 0.95 Then Tracés += 1
+            Next
+            Assert.True(Tracés > 20)
         Finally
             Cadrillage = 0
             Arrêter()
