@@ -106,7 +106,8 @@ Partial Public Class FeuilleDessin
             Next
             e.Button.Pushed = True
         End If
-        If Mode = "Imprimer" Then
+        ' Only a click on Imprimer prints; an undo that brings the print mode back does not.
+        If e.Button.Tag = "Imprimer" Then
             BarreEtat.Panels(0).Text = "IMPRESSION"
             ' Affiche que c'est en mode impression
             PrintDialog1.Document = PrintDocument1

@@ -203,6 +203,19 @@ Public Class TestsEdition
             Assert.Equal(1, F.Points.Count)
             Cliquer(F, 70, 70)
             Assert.Equal(2, F.Points.Count)
+            ' Annuler juste après Imprimer ne rouvre pas la boîte d'impression.
+            QuandModale(Sub(D) D.CancelButton.PerformClick())
+            Bouton(F.Marge, F.BoutonImprimer)
+            Dim Rouverte As Boolean = False
+            QuandModale(Sub(D)
+                            Rouverte = True
+                            D.CancelButton.PerformClick()
+                        End Sub)
+            Bouton(F.Marge, F.BoutonAnnuler)
+            Assert.False(Rouverte)
+            Assert.Equal(1, F.Points.Count)
+            ' La réponse restée en attente sert à la boîte suivante.
+            Bouton(F.Marge, F.BoutonImprimer)
         Finally
             Arrêter()
         End Try
