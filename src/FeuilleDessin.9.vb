@@ -44,6 +44,9 @@ Partial Public Class FeuilleDessin
         ElseIf Rep2.EntitéGéométrique = "" Then
             ' Points may serve as a limit, and are projected onto the trimmed entity.
             Rep2 = Repère(Pclick, Points, Droites, Cercles, Ellipses, Courbes, Nothing, Nothing, Rep1.EntitéGéométrique, Rep1.Indice)
+            ' A limit click that hits nothing cuts a line at the click point below. A curve, circle
+            ' or ellipse is left as it is, and the next click picks the limit again.
+            If Rep2.EntitéGéométrique = "Rien" And Rep1.EntitéGéométrique <> "Droite" Then Rep2 = Nothing : Exit Sub
 
             If Rep1.EntitéGéométrique = "Droite" Then
                 D = CType(Droites.Item(Rep1.Indice), Droite)
@@ -127,6 +130,7 @@ Partial Public Class FeuilleDessin
             End If
         ElseIf Rep1.EntitéGéométrique = "Cercle" Or Rep1.EntitéGéométrique = "Ellipse" Then
             Rep3 = Repère(Pclick, Points, Droites, Cercles, Ellipses, Courbes, Nothing, Nothing, Rep1.EntitéGéométrique, Rep1.Indice)
+            If Rep3.EntitéGéométrique = "Rien" Then Rep3 = Nothing : Exit Sub
             If Rep1.EntitéGéométrique = "Cercle" Then
                 C = CType(Cercles.Item(Rep1.Indice), Cercle)
                 uRep1 = C.Upoint(Rep1.PointDeRepère)

@@ -29,18 +29,19 @@ Public Class TestsEdition
             Dim D As Droite = Dernier(F.Droites)
             Assert.Equal(20.0, D.Origine.X, 9) : Assert.Equal(70.0, D.Extrémité.X, 9)
             Assert.Equal(1, F.Plans.Count)
-            ' Le cercle garde, entre les deux limites, l'arc qui tient le premier clic.
-            Cliquer(F, 220.5, 100) : Cliquer(F, 200.5, 119) : Cliquer(F, 200.5, 81)
+            ' Le cercle garde, entre les deux limites, l'arc qui tient le premier clic. Une limite
+            ' cliquée dans le vide (150, 20) est ignorée et redemandée.
+            Cliquer(F, 220.5, 100) : Cliquer(F, 150, 20) : Cliquer(F, 200.5, 119) : Cliquer(F, 200.5, 81)
             Dim A As Cercle = Dernier(F.Cercles)
             Assert.Equal(3 * Math.PI / 2, A.u0, 6) : Assert.Equal(5 * Math.PI / 2, A.u1, 6)
-            Cliquer(F, 244.5, 40) : Cliquer(F, 260.5, 54) : Cliquer(F, 260.5, 26)
+            Cliquer(F, 244.5, 40) : Cliquer(F, 260.5, 54) : Cliquer(F, 150, 20) : Cliquer(F, 260.5, 26)
             A = Dernier(F.Cercles)
             Assert.Equal(Math.PI / 2, A.u0, 6) : Assert.Equal(3 * Math.PI / 2, A.u1, 6)
-            Cliquer(F, 230.5, 160) : Cliquer(F, 200.5, 174) : Cliquer(F, 200.5, 146)
+            Cliquer(F, 230.5, 160) : Cliquer(F, 150, 20) : Cliquer(F, 200.5, 174) : Cliquer(F, 200.5, 146)
             Dim L As Ellipse = Dernier(F.Ellipses)
             Assert.Equal(3 * Math.PI / 2, L.u0, 2) : Assert.Equal(5 * Math.PI / 2, L.u1, 2)
             ' La courbe, coupée par la verticale x = 70, garde son début.
-            Cliquer(F, C.Indice(5).X, C.Indice(5).Y) : Cliquer(F, 70.5, 178)
+            Cliquer(F, C.Indice(5).X, C.Indice(5).Y) : Cliquer(F, 150, 20) : Cliquer(F, 70.5, 178)
             Dim Coupée As Courbe = Dernier(F.Courbes)
             Assert.Equal(C.Indice(1).X, Coupée.Indice(1).X)
             Assert.Equal(70.0, Coupée.Indice(Coupée.Longueur).X, 1)
