@@ -147,8 +147,9 @@ Partial Public Class FeuilleDessin
                         Cercle1.Centre = ModuleGéométrie.RepèrePoint(Pclick, Points, Droites, Cercles, Ellipses, Courbes, True)
                         ' The radius reaches from the new centre to the edge of the picked circle.
                         ' With centres 10 apart and a picked radius of 3, it is 7. A centre inside
-                        ' the picked circle gives a negative radius.
-                        Cercle1.Rayon = (DistPP(Cercle1.Centre, Cercles(Rep1.Indice).Centre) - Cercles(Rep1.Indice).Rayon)
+                        ' the picked circle gives the inner tangent: 3 apart and a picked radius
+                        ' of 10 also give 7.
+                        Cercle1.Rayon = Math.Abs(DistPP(Cercle1.Centre, Cercles(Rep1.Indice).Centre) - Cercles(Rep1.Indice).Rayon)
                         Rep1 = New ObjetRepéré
                     End If
                 End If

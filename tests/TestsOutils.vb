@@ -280,7 +280,12 @@ Public Class TestsOutils
             Assert.Equal(22.5, DistPP(C.Centre, New Po1(200, 60)), 6)
             Assert.Equal(22.5, DistPP(C.Centre, New Po1(240, 60)), 6)
             Assert.True(C.Centre.Y > 60)
-            Assert.Equal(9, F.Cercles.Count - 2)
+            ' Un centre pris dans le cercle donne le cercle tangent de l'intérieur.
+            F.MnuCercleTgCC.PerformClick()
+            Cliquer(F, 225.5, 60) : Cliquer(F, 200, 75)
+            C = Dernier(F.Cercles)
+            Assert.Equal(25 - DistPP(C.Centre, New Po1(200, 60)), C.Rayon, 9)
+            Assert.Equal(10, F.Cercles.Count - 2)
         Finally
             Arrêter()
         End Try
