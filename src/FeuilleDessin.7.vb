@@ -130,6 +130,8 @@ Partial Public Class FeuilleDessin
                     If Rep2.EntitéGéométrique = "Droite" Then Voir(Droites(Rep2.Indice))
                 ElseIf Rep3.EntitéGéométrique <> "Droite" Then
                     Rep3 = ModuleGéométrie.Repère(Pclick, Nothing, Droites, Nothing, Nothing, Nothing, Nothing, Nothing, "Droite", Rep2.Indice)
+                    ' The search skips only the second line; the first one picked again is refused.
+                    If Rep3.Indice = Rep1.Indice Then Rep3 = New ObjetRepéré
                     If Rep3.EntitéGéométrique = "Droite" Then
                         Cercle1 = ModuleGéométrie.CrclTang3drt(CType(Droites(Rep1.Indice), Droite), Rep1.PointDeRepère, CType(Droites(Rep2.Indice), Droite), Rep2.PointDeRepère, CType(Droites(Rep3.Indice), Droite), Rep3.PointDeRepère)
                         Rep1 = New ObjetRepéré
@@ -159,7 +161,7 @@ Partial Public Class FeuilleDessin
                     Rep1 = ModuleGéométrie.Repère(Pclick, Nothing, Nothing, Cercles, Nothing, Nothing, Nothing, Nothing, "", 0)
                     If Rep1.EntitéGéométrique = "Cercle" Then Voir(Cercles(Rep1.Indice))
                 ElseIf Rep2.EntitéGéométrique <> "Cercle" Then
-                    Rep2 = ModuleGéométrie.Repère(Pclick, Nothing, Nothing, Cercles, Nothing, Nothing, Nothing, Nothing, "", 0)
+                    Rep2 = ModuleGéométrie.Repère(Pclick, Nothing, Nothing, Cercles, Nothing, Nothing, Nothing, Nothing, "Cercle", Rep1.Indice)
                     If Rep2.EntitéGéométrique = "Cercle" Then Voir(Cercles(Rep2.Indice))
                 Else
                     ' The sign of the typed radius is ignored here, while method 7 uses it as
