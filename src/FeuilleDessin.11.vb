@@ -361,7 +361,7 @@ Partial Public Class FeuilleDessin
             Racine = Microsoft.VisualBasic.Left(Racine, InStr(Racine, ".") - 1)
             Text = Racine
             'Extraction du dernier chemin
-            Chemin = Microsoft.VisualBasic.Left(Fichier, InStr(Fichier, Racine) - 1)
+            Chemin = Microsoft.VisualBasic.Left(Fichier, Len(Fichier) - Len(Dir(Fichier)))
             Fmr.DernierChemin = Chemin
             RécentsUpdate()
         End If

@@ -8,10 +8,10 @@ Partial Public Class FeuilleDessin
     Private Sub DessineCote(ByVal Cte As Cote, ByVal Graphique As Graphics, ByVal Plus As Boolean)
         Dim CouleurCte As Color
 
+        If Cte.Couleur.Equals(Color.Empty) Then Cte.Couleur = CouleurEncre
         ' Each channel is pulled three quarters of the way toward 255, so extension lines come out
         ' paler than the arrows and text. For example, R=0 gives 191 and R=128 gives 223.
         CouleurCte = Color.FromArgb(CInt(Cte.Couleur.R / 4 + 191), CInt(Cte.Couleur.G / 4 + 191), CInt(Cte.Couleur.B / 4 + 191))
-        If Cte.Couleur.Equals(Color.Empty) Then Cte.Couleur = CouleurEncre
 
         Dim Loupe As New Po1
         Loupe.X = Loupe1.centre.x - Me.PictureBox1.Left

@@ -445,18 +445,20 @@ Partial Public Class FeuilleDessin
         Dim Loupe_Point As New Po1
         Dim SzeF As New SizeF
         Dim Blc As New SolidBrush(CouleurPapier)
+        Dim Encre As New SolidBrush(Txt.Couleur)
+        Dim Format As New StringFormat
         Dim X, Y As Single
         ' Always measured on the sheet graphics, so for the magnifier the size is scaled by Zoom
         ' below. Strings wider than 500 wrap. Half the size is then subtracted, which centres the
         ' text on its position.
         SzeF = Me.Graphique.MeasureString(Txt.Chaine, _
-            Txt.Police, New SizeF(500, 500), New StringFormat, _
+            Txt.Police, New SizeF(500, 500), Format, _
             0, 0)
         X = (DécalX + Txt.Position.X) * Echelle - SzeF.Width / 2
         Y = (DécalY - Txt.Position.Y) * Echelle - SzeF.Height / 2
 
         If Plus Then
-            Dim Font As New Font(Police.FontFamily, Txt.Police.Size * Zoom, _
+            Dim Font As New Font(Txt.Police.FontFamily, Txt.Police.Size * Zoom, _
                 Txt.Police.Style, Txt.Police.Unit)
             Loupe_Point.X = Loupe1.centre.x - PictureBox1.Left '  Top et Left du PictureBox de la Loupe.
             Loupe_Point.Y = Loupe1.centre.y - PictureBox1.Top
@@ -467,12 +469,16 @@ Partial Public Class FeuilleDessin
             ' The paper-coloured box behind the text hides lines drawn earlier.
             Graphique.FillRectangle(Blc, X, Y, SzeF.Width, SzeF.Height)
             Graphique.DrawString(Txt.Chaine, Font, _
-                New SolidBrush(Txt.Couleur), X, Y)
+                Encre, X, Y)
+            Font.Dispose()
         Else
             Graphique.FillRectangle(Blc, X, Y, SzeF.Width, SzeF.Height)
             Graphique.DrawString(Txt.Chaine, Txt.Police, _
-                New SolidBrush(Txt.Couleur), X, Y)
+                Encre, X, Y)
         End If
+        Blc.Dispose()
+        Encre.Dispose()
+        Format.Dispose()
 
     End Sub
 

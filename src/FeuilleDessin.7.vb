@@ -335,13 +335,14 @@ Partial Public Class FeuilleDessin
 #Region "Routines"
 
     ''' <summary>
-    ''' Temps is in seconds, measured against Timer, which counts seconds since midnight. The loop
-    ''' spins on the calling thread and processes no window messages while it waits.
+    ''' Temps is in seconds, measured against Timer, which counts seconds since midnight, so a wait
+    ''' across midnight adds a day to the difference. The loop spins on the calling thread and
+    ''' processes no window messages while it waits.
     ''' </summary>
     Private Sub Pause(ByVal Temps As Integer)
         Dim lastTime As Double
         lastTime = Microsoft.VisualBasic.Timer
-        Do Until Microsoft.VisualBasic.Timer - lastTime > Temps
+        Do Until (Microsoft.VisualBasic.Timer - lastTime + 86400) Mod 86400 > Temps
         Loop
     End Sub
 
