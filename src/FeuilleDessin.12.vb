@@ -41,6 +41,7 @@ Partial Public Class FeuilleDessin
 		Textes = New Collection()
 		FichierEntrée = FreeFile
 		FileOpen(FichierEntrée, Fichier, OpenMode.Input)
+		On Error GoTo Erreur
 		' Input reads delimited fields one after another, so every read below must follow the
 		' writer's field order exactly. One missing or extra field shifts all later values.
 		Input(FichierEntrée, Titre)
@@ -146,9 +147,9 @@ Partial Public Class FeuilleDessin
 			'Lecture des Cotes
 			On Error GoTo Erreur
 			
-			' On Error GoTo Erreur is set above this count, so from here on a failed read, such as
+			' On Error GoTo Erreur is set from the opening of the file, so a failed read, such as
 			' the end of a file saved without dimensions, jumps to closing the file and keeps what
-			' was read. Earlier reads are not covered by it.
+			' was read.
 			Input(FichierEntrée, k)
 			For i = 1 To k
 				' Each type reads a different set of fields. Fields that a type does not read keep
@@ -433,8 +434,8 @@ Partial Public Class FeuilleDessin
 				Next i
 			End If
 		End If
-' Normal flow also reaches this label, so every layout, and a failed dimension read, ends by
-' closing the file.
+' Normal flow also reaches this label, so every layout, and any failed read, ends by closing
+' the file.
 Erreur: 
 		FileClose(FichierEntrée)
 	End Sub

@@ -29,6 +29,8 @@ Partial Public Class FeuilleDessin
         ' Output mode creates the file, or empties it if it already exists, before anything is
         ' written.
         FileOpen(Num, Fichier, OpenMode.Output)
+        ' A failed write still closes the file below, and its error then goes on to the caller.
+        Try
 
         ' On écrit les données du dessin : 
         Write(Num, Entete)
@@ -227,7 +229,9 @@ Partial Public Class FeuilleDessin
         Next
 
         ' On ferme le fichier : 
+        Finally
         FileClose(Num)
+        End Try
 
     End Sub
 
