@@ -63,7 +63,7 @@ Partial Public Class FeuilleDessin
         ff.NumericUpDown2.Value = TailleDesFlèches
         ff.FontDialog1.Font = Police
         ff.ShowDialog()
-        If ff.annulation Then Exit Sub
+        If ff.annulation Then ff.Dispose() : Exit Sub
         ' From here on, a failing statement is skipped and the remaining ones still run, so a bad
         ' entry leaves only its own field unchanged.
         On Error Resume Next
@@ -90,6 +90,7 @@ Partial Public Class FeuilleDessin
         Police = ff.FontDialog1.Font
         PictureBox1.Refresh()
         If Loupe1.Visible Then Loupe1.Refresh()
+        ff.Dispose()
     End Sub
     Private Sub Loupe1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Loupe1.KeyDown
         If e.Control And e.KeyCode = Keys.D Then

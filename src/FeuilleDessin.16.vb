@@ -409,13 +409,13 @@ Partial Public Class FeuilleDessin
     Private Sub DessinePoint(ByVal Pt As Po1, ByVal Graphique As Graphics, ByVal plus As Boolean)
 
         Dim Loupe As New Po1
-        Dim StyleCroix As New Pen(Pt.Couleur)
         ' Points with X or Y not above 0, or beyond the picture box once scaled by Echelle, are
         ' not drawn. Screen Y runs down from DécalY, as in y1 below.
         If (DécalY - Pt.Y) * Echelle > Me.PictureBox1.Height Then Exit Sub
         If Pt.Y <= 0 Then Exit Sub
         If Pt.X * Echelle > Me.PictureBox1.Width Then Exit Sub
         If Pt.X <= 0 Then Exit Sub
+        Dim StyleCroix As New Pen(Pt.Couleur)
         StyleCroix.Color = Pt.Couleur
         StyleCroix.Width = (1 / FacteurEpais)
 
@@ -451,6 +451,7 @@ Partial Public Class FeuilleDessin
             y2 = (y2 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
         End If
         Graphique.DrawLine(StyleCroix, x1, y1, x2, y2)
+        StyleCroix.Dispose()
 
 
     End Sub
@@ -484,6 +485,7 @@ Partial Public Class FeuilleDessin
 
             Graphique.DrawLine(StyleLigne, x1, y1, x2, y2)
         End If
+        StyleLigne.Dispose()
 
     End Sub
     Private Sub DessineCercle(ByVal Crcl As Cercle, ByVal Graphique As Graphics, ByVal Plus As Boolean)
@@ -514,6 +516,7 @@ Partial Public Class FeuilleDessin
             StyleCercle.Width = (Crcl.Largeur / FacteurEpais)
             Graphique.DrawArc(StyleCercle, x1, y1, diam1, diam2, -CSng((Crcl.u0 * 180 / Pi)), -CSng(((Crcl.u1 - Crcl.u0) * 180 / Pi)))
         End If
+        StyleCercle.Dispose()
 
     End Sub
     Private Sub DessineTexteCote(ByVal Cte As Cote, ByVal Graphique As Graphics, ByVal Plus As Boolean, ByVal Couleur As Color)
@@ -523,9 +526,11 @@ Partial Public Class FeuilleDessin
 
         Dim tp As New SizeF
         Dim m As New SolidBrush(CouleurPapier)
+        Dim Encre As New SolidBrush(Couleur)
+        Dim Format As New StringFormat
 
         ' The label is measured once within a 500×500 layout box and centred on PointTexte.
-        tp = Graphique.MeasureString(Cte.Text, Police, New SizeF(500, 500), New StringFormat, NbCaractères, NbLignes)
+        tp = Graphique.MeasureString(Cte.Text, Police, New SizeF(500, 500), Format, NbCaractères, NbLignes)
 
         Dim x1 As Single = (DécalX + Cte.PointTexte.X) * Echelle - tp.Width / 2
         Dim y1 As Single = (DécalY - Cte.PointTexte.Y) * Echelle - tp.Height / 2
@@ -543,11 +548,15 @@ Partial Public Class FeuilleDessin
             ' The paper-coloured box is painted first so lines under the label do not show through
             ' the text.
             Graphique.FillRectangle(m, x1, y1, tp.Width, tp.Height)
-            Graphique.DrawString(Cte.Text, Police1, New SolidBrush(Couleur), x1, y1)
+            Graphique.DrawString(Cte.Text, Police1, Encre, x1, y1)
+            Police1.Dispose()
         Else
             Graphique.FillRectangle(m, x1, y1, tp.Width, tp.Height)
-            Graphique.DrawString(Cte.Text, Police, New SolidBrush(Couleur), x1, y1)
+            Graphique.DrawString(Cte.Text, Police, Encre, x1, y1)
         End If
+        m.Dispose()
+        Encre.Dispose()
+        Format.Dispose()
 
     End Sub
     ''' <summary>

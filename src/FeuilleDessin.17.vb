@@ -186,6 +186,7 @@ Partial Public Class FeuilleDessin
             Pts(UBound(Pts)).Y = (Pts(UBound(Pts)).Y - Loupe_Point.Y) * Zoom + Loupe1.Height / 2
         End If
         Graphique.DrawLines(Pen, Pts)
+        Pen.Dispose()
     End Sub
 
     ''' <summary>
@@ -228,6 +229,7 @@ Partial Public Class FeuilleDessin
             End If
         Next
         Graphique.DrawLines(Pen, Pts)
+        Pen.Dispose()
     End Sub
 
     ''' <summary>

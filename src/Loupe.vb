@@ -10,10 +10,12 @@ Public Class Loupe
     Private Sub Loupe_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim stylo As Pen
         Dim ellipse As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath
+        Dim Ancienne As Region = Region
 
         ' Limite le contrôle au disque.
         ellipse.AddEllipse(0, 0, Width, Height)
         Region = New Region(ellipse)
+        If Ancienne IsNot Nothing Then Ancienne.Dispose()
 
         ' Dessin du fond
         stylo = New Pen(Color.FromArgb(250, 250, 250))
@@ -25,6 +27,8 @@ Public Class Loupe
         stylo.Color = Color.FromArgb(230, 230, 230)
         stylo.Width = 3
         e.Graphics.DrawEllipse(stylo, 2, 2, Width - 4, Height - 4)
+        stylo.Dispose()
+        ellipse.Dispose()
     End Sub
 
     Public Property centre()
