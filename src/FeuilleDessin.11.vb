@@ -356,9 +356,9 @@ Partial Public Class FeuilleDessin
             Fichier = boite.FileName
             Sauvegarde(Fichier)
             ' Dir returns only the file name, which is cut at its first dot. For example,
-            ' "plan.v2.cao" gives "plan".
+            ' "plan.v2.cao" gives "plan", and a name with no dot is kept whole.
             Racine = Dir(Fichier)
-            Racine = Microsoft.VisualBasic.Left(Racine, InStr(Racine, ".") - 1)
+            Racine = Microsoft.VisualBasic.Left(Racine, InStr(Racine & ".", ".") - 1)
             Text = Racine
             'Extraction du dernier chemin
             Chemin = Microsoft.VisualBasic.Left(Fichier, Len(Fichier) - Len(Dir(Fichier)))

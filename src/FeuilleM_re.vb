@@ -38,10 +38,10 @@ Public Class FeuilleMère
         Fds.MdiParent = Me
         If (Command() <> "") Then
             Fds.Fichier = Command()
-            ' The command line is taken as one path in double quotes; the first and last
+            ' The command line is taken as one path. In double quotes, its first and last
             ' characters are dropped, so "C:\Plans\mur.cao" with its quotes becomes
-            ' C:\Plans\mur.cao.
-            Fds.Fichier = Mid$(Fds.Fichier, 2, Len(Fds.Fichier) - 2)
+            ' C:\Plans\mur.cao; without quotes, it is kept as it is.
+            If Microsoft.VisualBasic.Left(Fds.Fichier, 1) = Chr(34) Then Fds.Fichier = Mid$(Fds.Fichier, 2, Len(Fds.Fichier) - 2)
         Else
             If (NbrRécents > 0) Then
                 ' Startup reload needs both a stored first entry that still exists and the option
@@ -53,19 +53,20 @@ Public Class FeuilleMère
             End If
         End If
 
-        ' With no file to load, the drawing form created above stays hidden.
-        If (Fds.Fichier = "") Then Exit Sub
+        ' With no file to load, or a file that does not exist, the drawing form created above
+        ' stays hidden.
+        If (Fds.Fichier = "") OrElse (Dir(Fds.Fichier) = "") Then Exit Sub
 
         ' Dir returns only the file name when the file exists and "" when it does not, so it
         ' serves as both the existence test and the name extraction.
         Fds.Racine = Dir(Fds.Fichier)
         ' The root is the file name up to its first dot, so "mur.v2.cao" gives "mur". A name with
-        ' no dot gives Left a length of -1, which raises an exception.
-        Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+        ' no dot is kept whole.
+        Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
         Fds.Text = Fds.Racine
-        ' The folder is everything before the first occurrence of the root in the full path, with
-        ' its trailing backslash: C:\Plans\mur.cao gives "C:\Plans\".
-        Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+        ' The folder is the full path less the file name, with its trailing backslash:
+        ' C:\Plans\mur.cao gives "C:\Plans\", even in a folder named like the file.
+        Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
         DernierChemin = Fds.Chemin
         Call Fds.Lire(Fds.Fichier)
         Fds.Show()
@@ -236,17 +237,19 @@ Public Class FeuilleMère
                 If (Dir(.FileName) = "") Then
                     ' Style 16 shows the critical-error icon.
                     MsgBox(.FileName & Chr(13) & "Le fichier n' existe pas ", 16, "ATTENTION")
+                    .Dispose()
                     Exit Sub
                 End If
                 'Vérification qu' il n' est pas déja ouvert
                 Nom = Dir(.FileName)
-                Nom = Microsoft.VisualBasic.Left(Nom, InStr(Nom, ".") - 1)
+                Nom = Microsoft.VisualBasic.Left(Nom, InStr(Nom & ".", ".") - 1)
                 ' Open windows are matched by root name only, so two files with the same name in
                 ' different folders count as the same drawing.
                 For J = 0 To MdiChildren.Length - 1
                     If (MdiChildren(J).Text = Nom) Then
                         'Activation de la feuille si déja ouverte
                         MdiChildren(J).Activate()
+                        .Dispose()
                         Exit Sub
                     End If
                 Next
@@ -255,9 +258,9 @@ Public Class FeuilleMère
                 Fds.MdiParent = Me
                 Fds.Fichier = .FileName
                 Fds.Racine = Dir(Fds.Fichier)
-                Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+                Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
                 Fds.Text = Fds.Racine
-                Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+                Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
                 'Sauvegarde du dernier chemin
                 DernierChemin = Fds.Chemin
                 Call Fds.Lire(Fds.Fichier)
@@ -286,9 +289,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(1)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)
@@ -301,9 +304,9 @@ Public Class FeuilleMère
         Fds.MdiParent = Me
         Fds.Fichier = FichiersRécents(1)
         Fds.Racine = Dir(Fds.Fichier)
-        Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+        Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
         Fds.Text = Fds.Racine
-        Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+        Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
         'Sauvegarde du dernier chemin
         DernierChemin = Fds.Chemin
         Call Fds.Lire(Fds.Fichier)
@@ -326,9 +329,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(2)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)
@@ -350,9 +353,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(3)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)
@@ -374,9 +377,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(4)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)
@@ -398,9 +401,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(5)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)
@@ -422,9 +425,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(6)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)
@@ -445,9 +448,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(7)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)
@@ -469,9 +472,9 @@ Public Class FeuilleMère
             Fds.MdiParent = Me
             Fds.Fichier = FichiersRécents(8)
             Fds.Racine = Dir(Fds.Fichier)
-            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine, ".") - 1)
+            Fds.Racine = Microsoft.VisualBasic.Left(Fds.Racine, InStr(Fds.Racine & ".", ".") - 1)
             Fds.Text = Fds.Racine
-            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, InStr(Fds.Fichier, Fds.Racine) - 1)
+            Fds.Chemin = Microsoft.VisualBasic.Left(Fds.Fichier, Len(Fds.Fichier) - Len(Dir(Fds.Fichier)))
             'Sauvegarde du dernier chemin
             DernierChemin = Fds.Chemin
             Call Fds.Lire(Fds.Fichier)

@@ -72,20 +72,26 @@ Public Class TestsFichier
     <Fact>
     Sub LigneDeCommande_OuvreLeDessin()
         Dim Plan As String = Essai("plan3")
-        Effacer()
-        Dim Info As New ProcessStartInfo("mono", """" & IO.Path.Combine(Microsoft.VisualBasic.Compatibility.VB6.GetPath(), "DESSIN.exe") & """ ""\""" & Plan & "\""""")
-        Info.UseShellExecute = False
-        Dim Programme As Process = Process.Start(Info)
-        Try
-            ' La fenêtre du dessin ouvert se place en tête des récents quand elle s'active.
-            Dim Fin As Date = Now.AddSeconds(30)
-            While GetSetting(NomApplication, "Récents", "Fichier1", "") <> Plan And Now < Fin
-                Threading.Thread.Sleep(200)
-            End While
-            Assert.Equal(Plan, GetSetting(NomApplication, "Récents", "Fichier1", ""))
-        Finally
-            Programme.Kill()
-        End Try
+        Dim SansPoint As String = Plan.Replace(".cao", "")
+        IO.File.Copy(Plan, SansPoint, True)
+        ' Entre guillemets comme Windows le passe, puis sans guillemets, puis sans point.
+        For Each Argument As String In New String() {"\""" & Plan & "\""", Plan, SansPoint}
+            Effacer()
+            Dim Info As New ProcessStartInfo("mono", """" & IO.Path.Combine(Microsoft.VisualBasic.Compatibility.VB6.GetPath(), "DESSIN.exe") & """ """ & Argument & """")
+            Info.UseShellExecute = False
+            Dim Programme As Process = Process.Start(Info)
+            Dim Attendu As String = Argument.Replace("\""", "")
+            Try
+                ' La fenêtre du dessin ouvert se place en tête des récents quand elle s'active.
+                Dim Fin As Date = Now.AddSeconds(30)
+                While GetSetting(NomApplication, "Récents", "Fichier1", "") <> Attendu And Now < Fin
+                    Threading.Thread.Sleep(200)
+                End While
+                Assert.Equal(Attendu, GetSetting(NomApplication, "Récents", "Fichier1", ""))
+            Finally
+                Programme.Kill()
+            End Try
+        Next
     End Sub
 
     <Fact>
