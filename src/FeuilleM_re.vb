@@ -156,12 +156,13 @@ Public Class FeuilleMère
                 NomFichier = FichiersRécents(Menu.Index + 1)
                 NomFichier = Dir(NomFichier)
                 'test d' existence du fichier
+                ' A missing file only hides its own item; when it is the first, Dernier is greyed
+                ' below.
                 If (Len(NomFichier) = 0) Then
-                    Me.mnuFichiersRécents.Enabled = False
-                    Me.mnuFichierRécent.Enabled = False
-                    Exit Sub
+                    Menu.Visible = False
+                    Continue For
                 End If
-                NomFichier = Microsoft.VisualBasic.Left(NomFichier, InStr(NomFichier, ".") - 1)
+                NomFichier = Microsoft.VisualBasic.Left(NomFichier, InStr(NomFichier & ".", ".") - 1)
                 'Mise en place du menu
                 Menu.Text = NomFichier
                 Menu.Enabled = True
@@ -194,7 +195,7 @@ Public Class FeuilleMère
             End If
         End If
         'Activation du menu fichier récent
-        If ((ActiveMdiChild Is Nothing) And (NbrRécents > 0)) Then
+        If ((ActiveMdiChild Is Nothing) And (NbrRécents > 0) And Me.mnuFichiersRécents.MenuItems.Item(0).Visible) Then
             Me.mnuFichierRécent.Enabled = True
         Else
             Me.mnuFichierRécent.Enabled = False

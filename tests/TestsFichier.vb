@@ -311,6 +311,11 @@ Public Class TestsFichier
             Application.DoEvents()
             Assert.Equal(Nombre, Fmr.MdiChildren.Length)
             Assert.Equal("plan2", Fmr.ActiveMdiChild.Text)
+            ' Un fichier disparu ne cache que son article.
+            IO.File.Delete(Plan1)
+            Fmr.MnuFichier.PerformSelect()
+            Assert.True(Fmr.mnuFichiersRécents.Enabled)
+            Assert.Equal("plan2 True False", Fmr.mnuRécent1.Text & " " & Fmr.mnuRécent1.Visible & " " & Fmr.mnuRécent2.Visible)
         Finally
             Arrêter()
         End Try
