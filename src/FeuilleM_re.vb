@@ -537,7 +537,9 @@ Public Class FeuilleMère
             Me.OptionChargementInitialAutomatique = True
             If NbrRécents > 0 Then
                 ' Turning the option on also opens the first recent file right away, through the
-                ' same handler as the first item of the Récents menu.
+                ' same handler as the first item of the Récents menu. The items are filled again
+                ' first, so its Checked tells whether that file is already open.
+                MnuFichier_Select(Me, e)
                 Me.mnuRécent1.PerformClick()
             End If
         End If

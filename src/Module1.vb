@@ -44,6 +44,7 @@ Module Module1
                     FichiersRécents(NumEcrit) = FichiersRécents(NumLu)
                 End If
             Next NumLu
+            On Error GoTo 0
             ' If every file is missing, the array keeps its old length and NbrRécents is 0.
             If NbrRécents > 0 Then
                 ReDim Preserve FichiersRécents(NbrRécents)
