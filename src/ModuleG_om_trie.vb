@@ -1384,7 +1384,7 @@ Module ModuleGéométrie
             End If
         Else
             Angle3points = Math.Atan(SinAngle / CosAngle)
-            If CosAngle < 0 Then Angle3points = Angle3points + Pi * Math.Sign(SinAngle)
+            If CosAngle < 0 Then Angle3points = Angle3points + If(SinAngle < 0, -Pi, Pi)
         End If
     End Function
 

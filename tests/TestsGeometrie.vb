@@ -176,6 +176,8 @@ Public Class TestsGeometrie
     Sub RotationEtConversions()
         Égal(0, 10, Rotation(New Po1(10, 0), New Po1(0, 0), 90))
         Égal(5, 5, Rotation(New Po1(15, 5), New Po1(10, 5), 180))
+        ' Angle au sommet de trois points alignés de part et d'autre : un demi-tour.
+        Assert.Equal(Math.PI, Angle3points(New Po1(1, 0), New Po1(0, 0), New Po1(-1, 0)), 9)
         Assert.Equal("3.14", Caranum(3.14159))
         Assert.Equal("2", Caranum(2))
         Assert.Equal(3.5, Numcara("3,5"))
