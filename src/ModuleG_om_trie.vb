@@ -427,8 +427,9 @@ Module ModuleGéométrie
                     u = Drt.Upoint(P)
                     V = drt2.Upoint(P)
                     If u > 0 And u < 1 And V > 0 And V < 1 Then
-                        For K = I To J
-                            XY.Remove(I)
+                        ' The loop is made of the points I + 1 to J; point I starts the kept part.
+                        For K = I + 1 To J
+                            XY.Remove(I + 1)
                         Next
                         Exit Sub
                     End If
@@ -983,6 +984,7 @@ Module ModuleGéométrie
         Dim Ct As Cote
         Dim Txt As Texte
         Dim u As Double
+        Dim Format As New StringFormat
         If Not Points Is Nothing Then
             K = 0
             For Each Pt In Points
@@ -1059,7 +1061,7 @@ Module ModuleGéométrie
             K = 0
             For Each Txt In Textes
                 K += 1
-                SZ = Fds.Graphique.MeasureString(Txt.Chaine, Txt.Police, New SizeF(500, 500), New StringFormat, NumeroCaractères, NumeroLigne)
+                SZ = Fds.Graphique.MeasureString(Txt.Chaine, Txt.Police, New SizeF(500, 500), Format, NumeroCaractères, NumeroLigne)
                 ' Hit test on a box centred on Position, extending half the measured size divided
                 ' by Fds.Echelle on each side. A hit sets Lg to 0, so it beats every earlier
                 ' candidate, and a later text hit replaces it.
@@ -1074,6 +1076,7 @@ Module ModuleGéométrie
         ' Beyond Précision the type becomes "Rien", but Indice and PointDeRepère keep the last
         ' candidate.
         If Lg > Précision Then Repère.EntitéGéométrique = "Rien"
+        Format.Dispose()
     End Function
     ''' <summary>
     ''' Angle is in degrees, counterclockwise with Y up. Example: (10,0) rotated about the origin by
