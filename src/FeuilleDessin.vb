@@ -1,6 +1,7 @@
 Imports System.Windows.Forms
 Imports System.Math
 Imports System.Drawing
+Imports System.Drawing.Graphics
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
 
