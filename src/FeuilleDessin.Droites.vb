@@ -1,8 +1,7 @@
 Imports System.Drawing.Printing
 Imports System.Drawing.Drawing2D
 Imports System.Math
-Imports ModuleGéométrie
-Imports ModuleBiblio
+Imports DESSIN.ModuleGéométrie
 
 Partial Public Class FeuilleDessin
     Inherits System.Windows.Forms.Form

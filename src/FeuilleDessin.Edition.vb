@@ -1,6 +1,5 @@
 Imports System.IO.File
 Imports Microsoft.Win32
-Imports ModuleGéométrie.ConstructionEnsembles
 Imports System.Math
 
 

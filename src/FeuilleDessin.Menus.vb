@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Imports Microsoft.VisualBasic.Compatibility
-Imports ModuleGéométrie
+Imports DESSIN.ModuleGéométrie
 Imports VB = Microsoft.VisualBasic
 Imports System.Drawing.Printing
 Imports System.Math

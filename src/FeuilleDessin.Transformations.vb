@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports ModuleGéométrie
+Imports DESSIN.ModuleGéométrie
 Imports Microsoft.VisualBasic.Compatibility
 Partial Public Class FeuilleDessin
     Inherits System.Windows.Forms.Form

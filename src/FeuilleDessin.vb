@@ -5,7 +5,7 @@ Imports System.Drawing.Graphics
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
 
-Imports ModuleGéométrie
+Imports DESSIN.ModuleGéométrie
 
 ''' <summary>
 ''' Feuille de dessin principale
