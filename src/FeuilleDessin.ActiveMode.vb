@@ -12,7 +12,7 @@ Partial Public Class FeuilleDessin
 
 
     Public Sub ActiveMode()
-        Dim Item As PO1
+        Dim Item As Po1
         Dim ItemD As Droite
         Dim ItemC As Cercle
         Dim ItemE As Ellipse
@@ -46,7 +46,7 @@ Partial Public Class FeuilleDessin
                 End If
                 ' Once both coordinates are set, the point is stored or refused; resetting to (0,0)
                 ' then marks it as undefined for the next click or typed X and Y.
-                If Point1.X <> 0 And Point1.Y <> 0 Then Point1 = New PO1(0, 0)
+                If Point1.X <> 0 And Point1.Y <> 0 Then Point1 = New Po1(0, 0)
                 Prépare()
             Case "Droite"
                 DefDroite()
@@ -219,7 +219,7 @@ Partial Public Class FeuilleDessin
             Rep2 = Repère(Pclick, Nothing, Droites, Nothing, Nothing, Nothing, Nothing, Nothing, Rep1.EntitéGéométrique, Rep1.Indice)
             If Rep2.EntitéGéométrique = "Droite" Then
                 Droite2 = Droites.Item(Rep2.Indice) ' devient la deuxième droite à raccorder.
-                Dim PProjD2, PProjD1, PintP As PO1
+                Dim PProjD2, PProjD1, PintP As Po1
                 ' The intersection of the two untrimmed lines is used below to choose which end of
                 ' each line gets cut back to the tangent point.
                 PintP = Intersect2Drt(Droite1, Droite2)
