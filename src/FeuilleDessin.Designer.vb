@@ -66,7 +66,7 @@ Partial Public Class FeuilleDessin
         Me.BoutonCourbe = New System.Windows.Forms.ToolBarButton
         Me.Séparateur = New System.Windows.Forms.ToolBarButton
         Me.BoutonCote = New System.Windows.Forms.ToolBarButton
-        Me.MenuTexte = New System.Windows.Forms.ToolBarButton
+        Me.BoutonTexte = New System.Windows.Forms.ToolBarButton
         Me.MenuTrait = New System.Windows.Forms.ContextMenu
         Me.MnuContinu = New System.Windows.Forms.MenuItem
         Me.MnuPointillé = New System.Windows.Forms.MenuItem
@@ -198,7 +198,7 @@ Partial Public Class FeuilleDessin
         'BarreOutils
         '
         Me.BarreOutils.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.BarreOutils.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.BoutonPoint, Me.BoutonDroite, Me.BoutonCercle, Me.BoutonEllipse, Me.BoutonCourbe, Me.Séparateur, Me.BoutonCote, Me.MenuTexte})
+        Me.BarreOutils.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.BoutonPoint, Me.BoutonDroite, Me.BoutonCercle, Me.BoutonEllipse, Me.BoutonCourbe, Me.Séparateur, Me.BoutonCote, Me.BoutonTexte})
         Me.BarreOutils.ButtonSize = New System.Drawing.Size(80, 10)
         Me.BarreOutils.DropDownArrows = True
         Me.BarreOutils.Location = New System.Drawing.Point(0, 0)
@@ -490,12 +490,12 @@ Partial Public Class FeuilleDessin
         Me.BoutonCote.Text = "Cote"
         Me.BoutonCote.ToolTipText = "Cotation: Distance, Angle, Rayon, Diamètre"
         '
-        'MenuTexte
+        'BoutonTexte
         '
-        Me.MenuTexte.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
-        Me.MenuTexte.Tag = "Texte"
-        Me.MenuTexte.Text = "Texte"
-        Me.MenuTexte.ToolTipText = "Ajouter du texte"
+        Me.BoutonTexte.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        Me.BoutonTexte.Tag = "Texte"
+        Me.BoutonTexte.Text = "Texte"
+        Me.BoutonTexte.ToolTipText = "Ajouter du texte"
         '
         'MenuTrait
         '

@@ -68,7 +68,7 @@ Partial Public Class FeuilleDessin
     Friend WithEvents MnuPointCentre As System.Windows.Forms.MenuItem
     Friend WithEvents MnuDroitePerpendiculaire As System.Windows.Forms.MenuItem
     Friend WithEvents MnuDroiteBisectrice As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuTexte As System.Windows.Forms.ToolBarButton
+    Friend WithEvents BoutonTexte As System.Windows.Forms.ToolBarButton
     Friend WithEvents MnuAffichage As System.Windows.Forms.MenuItem
     Friend WithEvents MnuAffichageBarreOutils As System.Windows.Forms.MenuItem
     Friend WithEvents MnuDroiteParallèle As System.Windows.Forms.MenuItem

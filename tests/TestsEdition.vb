@@ -327,7 +327,7 @@ Public Class TestsEdition
         Dim Avant As Date = Now.AddSeconds(-1)
         Dim F As FeuilleDessin = Nouveau()
         Try
-            Bouton(F.BarreOutils, F.MenuTexte)
+            Bouton(F.BarreOutils, F.BoutonTexte)
             F.TextBox1.Text = "Essai impression"
             Cliquer(F, 100, 100)
             QuandModale(Sub(D) CType(D.AcceptButton, Button).PerformClick())

@@ -436,7 +436,7 @@ Public Class TestsOutils
     Sub Texte_PlacéEnMajusculesÀLaTailleChoisie()
         Dim F As FeuilleDessin = Nouveau()
         Try
-            Bouton(F.BarreOutils, F.MenuTexte)
+            Bouton(F.BarreOutils, F.BoutonTexte)
             Dim Normal As Single = Champ(F, "Police").Size
             F.MnuTexteTitre.PerformClick()
             F.TextBox1.Text = "Façade nord"
