@@ -13,10 +13,6 @@ Partial Public Class FeuilleDessin
         ' paler than the arrows and text. For example, R=0 gives 191 and R=128 gives 223.
         CouleurCte = Color.FromArgb(CInt(Cte.Couleur.R / 4 + 191), CInt(Cte.Couleur.G / 4 + 191), CInt(Cte.Couleur.B / 4 + 191))
 
-        Dim Loupe As New Po1
-        Loupe.X = Loupe1.centre.x - Me.PictureBox1.Left
-        Loupe.Y = Loupe1.centre.y - Me.PictureBox1.Top
-
         Dim Drt As Droite, Drt1 As Droite, Drt2 As Droite
         Dim u As Double, tmp As Double
 
