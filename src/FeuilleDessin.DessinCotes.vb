@@ -404,7 +404,7 @@ Partial Public Class FeuilleDessin
     End Sub
     Private Sub DessinePoint(ByVal Pt As Po1, ByVal Graphique As Graphics, ByVal plus As Boolean)
 
-        Dim Loupe As New Po1
+        Dim Loupe_Point As New Po1
         ' Points with X or Y not above 0, or beyond the picture box once scaled by Echelle, are
         ' not drawn. Screen Y runs down from DécalY, as in y1 below.
         If (DécalY - Pt.Y) * Echelle > Me.PictureBox1.Height Then Exit Sub
@@ -422,15 +422,15 @@ Partial Public Class FeuilleDessin
         Dim y1 As Single = (DécalY - Pt.Y) * Echelle
         Dim y2 As Single = (DécalY - Pt.Y) * Echelle
         If plus Then
-            Loupe.X = Loupe1.centre.x - Me.PictureBox1.Left
-            Loupe.Y = Loupe1.centre.y - Me.PictureBox1.Top
+            Loupe_Point.X = Loupe1.centre.x - Me.PictureBox1.Left
+            Loupe_Point.Y = Loupe1.centre.y - Me.PictureBox1.Top
             ' This maps sheet pixels into the magnifier, so the sheet point under the magnifier
             ' centre lands at its centre. For example, with Zoom=3, a point 10 px right of the
             ' centre in a 200 px wide magnifier lands at x=130.
-            x1 = (x1 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y1 = (y1 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
-            x2 = (x2 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y2 = (y2 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
+            x1 = (x1 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y1 = (y1 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
+            x2 = (x2 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y2 = (y2 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
         End If
         Graphique.DrawLine(StyleCroix, x1, y1, x2, y2)
 
@@ -439,12 +439,12 @@ Partial Public Class FeuilleDessin
         y1 = (DécalY - Pt.Y) * Echelle - TailleDesPoints / FacteurEcran
         y2 = (DécalY - Pt.Y) * Echelle + TailleDesPoints / FacteurEcran
         If plus Then
-            Loupe.X = Loupe1.centre.x - Me.PictureBox1.Left
-            Loupe.Y = Loupe1.centre.y - Me.PictureBox1.Top
-            x1 = (x1 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y1 = (y1 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
-            x2 = (x2 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y2 = (y2 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
+            Loupe_Point.X = Loupe1.centre.x - Me.PictureBox1.Left
+            Loupe_Point.Y = Loupe1.centre.y - Me.PictureBox1.Top
+            x1 = (x1 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y1 = (y1 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
+            x2 = (x2 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y2 = (y2 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
         End If
         Graphique.DrawLine(StyleCroix, x1, y1, x2, y2)
         StyleCroix.Dispose()
@@ -453,7 +453,7 @@ Partial Public Class FeuilleDessin
     End Sub
     Private Sub DessineDroite(ByVal Drt As Droite, ByVal Graphique As Graphics, ByVal Plus As Boolean)
 
-        Dim Loupe As New Po1
+        Dim Loupe_Point As New Po1
         Dim StyleLigne As New Pen(Drt.Couleur)
         If Drt.Style Is Nothing Then StyleLigne.DashStyle = DashStyle.Solid
         If Drt.Style IsNot Nothing Then StyleLigne.DashPattern = (Drt.Style)
@@ -464,15 +464,15 @@ Partial Public Class FeuilleDessin
         Dim y1 As Single = (DécalY - (Drt.u0 * (Drt.Pt1.Y - Drt.Pt0.Y) + Drt.Pt0.Y)) * Echelle
         Dim y2 As Single = (DécalY - (Drt.u1 * (Drt.Pt1.Y - Drt.Pt0.Y) + Drt.Pt0.Y)) * Echelle
         If Plus Then
-            Loupe.X = Loupe1.centre.x - Me.PictureBox1.Left
-            Loupe.Y = Loupe1.centre.y - Me.PictureBox1.Top
+            Loupe_Point.X = Loupe1.centre.x - Me.PictureBox1.Left
+            Loupe_Point.Y = Loupe1.centre.y - Me.PictureBox1.Top
             ' In the magnifier the pen width grows with Zoom. On the sheet it is divided by
             ' FacteurEpais instead.
             StyleLigne.Width = Drt.Largeur * Zoom
-            x1 = (x1 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y1 = (y1 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
-            x2 = (x2 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y2 = (y2 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
+            x1 = (x1 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y1 = (y1 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
+            x2 = (x2 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y2 = (y2 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
 
             Graphique.DrawLine(StyleLigne, x1, y1, x2, y2)
         Else
@@ -487,7 +487,7 @@ Partial Public Class FeuilleDessin
     Private Sub DessineCercle(ByVal Crcl As Cercle, ByVal Graphique As Graphics, ByVal Plus As Boolean)
         Dim StyleCercle As New Pen(Crcl.Couleur)
 
-        Dim Loupe As New Po1
+        Dim Loupe_Point As New Po1
         If Crcl.Style Is Nothing Then StyleCercle.DashStyle = DashStyle.Solid Else StyleCercle.DashPattern = (Crcl.Style)
         Dim x1 As Single = (DécalX + (Crcl.Centre.X - Crcl.Rayon)) * Echelle
         ' The bounding box's top uses Centre.Y + Rayon because Y is flipped on screen.
@@ -496,12 +496,12 @@ Partial Public Class FeuilleDessin
         Dim diam2 As Single = diam1
         If Plus Then
 
-            Loupe.X = Loupe1.centre.x - Me.PictureBox1.Left
-            Loupe.Y = Loupe1.centre.y - Me.PictureBox1.Top
+            Loupe_Point.X = Loupe1.centre.x - Me.PictureBox1.Left
+            Loupe_Point.Y = Loupe1.centre.y - Me.PictureBox1.Top
 
             StyleCercle.Width = Crcl.Largeur * Zoom
-            x1 = (x1 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y1 = (y1 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
+            x1 = (x1 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y1 = (y1 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
             diam1 = diam1 * Zoom
             diam2 = diam1
             ' Both angles are negated and converted to degrees because DrawArc measures clockwise
@@ -517,7 +517,7 @@ Partial Public Class FeuilleDessin
     End Sub
     Private Sub DessineTexteCote(ByVal Cte As Cote, ByVal Graphique As Graphics, ByVal Plus As Boolean, ByVal Couleur As Color)
 
-        Dim Loupe As New Po1
+        Dim Loupe_Point As New Po1
         Dim NbCaractères As Integer, NbLignes As Integer
 
         Dim tp As New SizeF
@@ -533,10 +533,10 @@ Partial Public Class FeuilleDessin
 
         If Plus Then
             Dim Police1 As New Font(Police.FontFamily, Police.Size * Zoom, Police.Style, Police.Unit)
-            Loupe.X = Loupe1.centre.x - Me.PictureBox1.Left
-            Loupe.Y = Loupe1.centre.y - Me.PictureBox1.Top
-            x1 = (x1 - Loupe.X) * Zoom + Me.Loupe1.Width / 2
-            y1 = (y1 - Loupe.Y) * Zoom + Me.Loupe1.Height / 2
+            Loupe_Point.X = Loupe1.centre.x - Me.PictureBox1.Left
+            Loupe_Point.Y = Loupe1.centre.y - Me.PictureBox1.Top
+            x1 = (x1 - Loupe_Point.X) * Zoom + Me.Loupe1.Width / 2
+            y1 = (y1 - Loupe_Point.Y) * Zoom + Me.Loupe1.Height / 2
             ' In the magnifier the measured size is scaled by Zoom rather than measured again with
             ' Police1.
             tp.Width = tp.Width * Zoom
