@@ -521,7 +521,7 @@ Partial Public Class FeuilleDessin
         Dim NbCaractères As Integer, NbLignes As Integer
 
         Dim tp As New SizeF
-        Dim m As New SolidBrush(CouleurPapier)
+        Dim Blc As New SolidBrush(CouleurPapier)
         Dim Encre As New SolidBrush(Couleur)
         Dim Format As New StringFormat
 
@@ -543,14 +543,14 @@ Partial Public Class FeuilleDessin
             tp.Height = tp.Height * Zoom
             ' The paper-coloured box is painted first so lines under the label do not show through
             ' the text.
-            Graphique.FillRectangle(m, x1, y1, tp.Width, tp.Height)
+            Graphique.FillRectangle(Blc, x1, y1, tp.Width, tp.Height)
             Graphique.DrawString(Cte.Text, Police1, Encre, x1, y1)
             Police1.Dispose()
         Else
-            Graphique.FillRectangle(m, x1, y1, tp.Width, tp.Height)
+            Graphique.FillRectangle(Blc, x1, y1, tp.Width, tp.Height)
             Graphique.DrawString(Cte.Text, Police, Encre, x1, y1)
         End If
-        m.Dispose()
+        Blc.Dispose()
         Encre.Dispose()
         Format.Dispose()
 
