@@ -24,9 +24,9 @@ Partial Public Class FeuilleDessin
 		Dim Point As ModuleGéométrie.Coordonnées
 		Dim Ux As Double, Uy As Double
 		Dim FStyle As FontStyle
-		Dim TP As Single
+		Dim TailleFont As Single
 		Dim FFont As String
-		Dim TailleFont As GraphicsUnit
+		Dim UnitéFont As GraphicsUnit
 		' A missing file returns before the collections are replaced, so the drawing already on
 		' screen stays as it was.
 		If Dir(Fichier) = "" Then Exit Sub
@@ -225,11 +225,11 @@ Partial Public Class FeuilleDessin
 			'Lecture des paramètres généraux
 			Input(FichierEntrée, Espace)
 			Input(FichierEntrée, FFont)
-			Input(FichierEntrée, TP)
-			Input(FichierEntrée, FStyle)
 			Input(FichierEntrée, TailleFont)
+			Input(FichierEntrée, FStyle)
+			Input(FichierEntrée, UnitéFont)
 			' The fields are read in this order: font name, size, style, unit.
-			Police = New Font(FFont, TP, FStyle, TailleFont)
+			Police = New Font(FFont, TailleFont, FStyle, UnitéFont)
 			Input(FichierEntrée, TailleDesFlèches)
 			If Titre = "micoplan3.1" Then 'Nouvelle version 3.1
 				Input(FichierEntrée, Cartouche)
@@ -424,10 +424,10 @@ Partial Public Class FeuilleDessin
 					Input(FichierEntrée, Contour)
 					CTexte.Couleur = Color.FromArgb(Contour)
 					Input(FichierEntrée, FFont)
-					Input(FichierEntrée, TP)
-					Input(FichierEntrée, FStyle)
 					Input(FichierEntrée, TailleFont)
-					CTexte.Police = New Font(FFont, TP, FStyle, TailleFont)
+					Input(FichierEntrée, FStyle)
+					Input(FichierEntrée, UnitéFont)
+					CTexte.Police = New Font(FFont, TailleFont, FStyle, UnitéFont)
 					Input(FichierEntrée, CTexte.Position.X)
 					Input(FichierEntrée, CTexte.Position.Y)
 					Textes.Add(CTexte)
