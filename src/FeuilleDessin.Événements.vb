@@ -214,44 +214,44 @@ Partial Public Class FeuilleDessin
         Dim Cou As Courbe
         ' If the pick matches none of the five kinds, nothing is changed, but the sheet is still
         ' repainted.
-        Dim RepDepath As ObjetRepéré = Repère(Pclick, Points, Droites, Cercles, Ellipses, Courbes, Nothing, Nothing, "", 0)
-        Select Case RepDepath.EntitéGéométrique
+        Dim Repéré As ObjetRepéré = Repère(Pclick, Points, Droites, Cercles, Ellipses, Courbes, Nothing, Nothing, "", 0)
+        Select Case Repéré.EntitéGéométrique
             Case "Point"
-                Poi = Points(RepDepath.Indice)
+                Poi = Points(Repéré.Indice)
                 Poi.Couleur = CouleurTraits
-                ' Add comes before Remove so that RepDepath.Indice still points at the old item: a
+                ' Add comes before Remove so that Repéré.Indice still points at the old item: a
                 ' Collection appends at the end, so earlier indices do not shift. The restyled
                 ' item ends up last in its collection.
                 Points.Add(Poi)
-                Points.Remove(RepDepath.Indice)
+                Points.Remove(Repéré.Indice)
             Case "Droite"
-                Drt = Droites(RepDepath.Indice)
+                Drt = Droites(Repéré.Indice)
                 Drt.Couleur = CouleurTraits
                 Drt.Style = Style
                 Drt.Largeur = Largeur
                 Droites.Add(Drt)
-                Droites.Remove(RepDepath.Indice)
+                Droites.Remove(Repéré.Indice)
             Case "Cercle"
-                Cer = Cercles(RepDepath.Indice)
+                Cer = Cercles(Repéré.Indice)
                 Cer.Couleur = CouleurTraits
                 Cer.Style = Style
                 Cer.Largeur = Largeur
                 Cercles.Add(Cer)
-                Cercles.Remove(RepDepath.Indice)
+                Cercles.Remove(Repéré.Indice)
             Case "Ellipse"
-                Ell = Ellipses(RepDepath.Indice)
+                Ell = Ellipses(Repéré.Indice)
                 Ell.Couleur = CouleurTraits
                 Ell.Style = Style
                 Ell.Largeur = Largeur
                 Ellipses.Add(Ell)
-                Ellipses.Remove(RepDepath.Indice)
+                Ellipses.Remove(Repéré.Indice)
             Case "Courbe"
-                Cou = Courbes(RepDepath.Indice)
+                Cou = Courbes(Repéré.Indice)
                 Cou.Couleur = CouleurTraits
                 Cou.Style = Style
                 Cou.Largeur = Largeur
                 Courbes.Add(Cou)
-                Courbes.Remove(RepDepath.Indice)
+                Courbes.Remove(Repéré.Indice)
         End Select
         PictureBox1.Refresh()
         If Loupe1.Visible Then Loupe1.Refresh()
