@@ -25,7 +25,7 @@ Partial Public Class FeuilleDessin
         Select Case Méthode(MenuCercle)
             Case 1
                 Loc = ModuleGéométrie.Repère(Pclick, Nothing, Nothing, Cercles, Nothing, Nothing, Nothing, Nothing, "", 0)
-                If Loc.EntitéGéométrique = "Cercle" Then Cercle1 = CType(Cercles(Loc.Indice), Cercle)
+                If Loc.EntitéGéométrique = "Cercle" Then Cercle1 = Cercles(Loc.Indice)
             Case 2 'Centre , Point ou Rayon Numérique
                 If Cercle1.Centre.X = 0 And Cercle1.Centre.Y = 0 Then
                     Cercle1.Centre = RepèrePoint(Pclick, Points, Droites, Cercles, Ellipses, Courbes, True)
@@ -48,7 +48,7 @@ Partial Public Class FeuilleDessin
                     Rep1 = ModuleGéométrie.Repère(Pclick, Nothing, Nothing, Cercles, Nothing, Nothing, Nothing, Nothing, "", 0)
                     If Rep1.EntitéGéométrique = "Cercle" Then
                         Voir(Cercles(Rep1.Indice))
-                        Cercle1 = CType(Cercles(Rep1.Indice), Cercle)
+                        Cercle1 = Cercles(Rep1.Indice)
                         Cercle1.Rayon = 0
                     End If
                 Else
@@ -96,7 +96,7 @@ Partial Public Class FeuilleDessin
                         Cercle1.Centre = RepèrePoint(Pclick, Points, Droites, Cercles, Ellipses, Courbes, True)
                         ' The radius is the distance from the centre to the line, so the circle
                         ' touches the line.
-                        Cercle1.Rayon = DistPD(Cercle1.Centre, CType(Droites(Rep1.Indice), Droite))
+                        Cercle1.Rayon = DistPD(Cercle1.Centre, Droites(Rep1.Indice))
                         Rep1 = New ObjetRepéré
                     End If
                 End If
@@ -114,7 +114,7 @@ Partial Public Class FeuilleDessin
                     '*** si 1er bouton inactif puis Clic sur Valeur Numérique
                 Else
                     Rayon = Numcara(TextBox1.Text)
-                    Cercle1 = ModuleGéométrie.CrclTang2DrtR(CType(Droites(Rep1.Indice), Droite), Rep1.PointDeRepère, CType(Droites(Rep2.Indice), Droite), Rep2.PointDeRepère, Rayon)
+                    Cercle1 = ModuleGéométrie.CrclTang2DrtR(Droites(Rep1.Indice), Rep1.PointDeRepère, Droites(Rep2.Indice), Rep2.PointDeRepère, Rayon)
                     Rep1 = New ObjetRepéré
                     Rep2 = New ObjetRepéré
                 End If
@@ -133,7 +133,7 @@ Partial Public Class FeuilleDessin
                     ' The search skips only the second line; the first one picked again is refused.
                     If Rep3.Indice = Rep1.Indice Then Rep3 = New ObjetRepéré
                     If Rep3.EntitéGéométrique = "Droite" Then
-                        Cercle1 = ModuleGéométrie.CrclTang3drt(CType(Droites(Rep1.Indice), Droite), Rep1.PointDeRepère, CType(Droites(Rep2.Indice), Droite), Rep2.PointDeRepère, CType(Droites(Rep3.Indice), Droite), Rep3.PointDeRepère)
+                        Cercle1 = ModuleGéométrie.CrclTang3drt(Droites(Rep1.Indice), Rep1.PointDeRepère, Droites(Rep2.Indice), Rep2.PointDeRepère, Droites(Rep3.Indice), Rep3.PointDeRepère)
                         Rep1 = New ObjetRepéré
                         Rep2 = New ObjetRepéré
                         Rep3 = New ObjetRepéré
@@ -167,7 +167,7 @@ Partial Public Class FeuilleDessin
                     ' The sign of the typed radius is ignored here, while method 7 uses it as
                     ' typed.
                     Rayon = Math.Abs(Numcara(TextBox1.Text))
-                    Cercle1 = ModuleGéométrie.CrclTang2CrclR(CType(Cercles(Rep1.Indice), Cercle), Rep1.PointDeRepère, CType(Cercles(Rep2.Indice), Cercle), Rep2.PointDeRepère, Rayon)
+                    Cercle1 = ModuleGéométrie.CrclTang2CrclR(Cercles(Rep1.Indice), Rep1.PointDeRepère, Cercles(Rep2.Indice), Rep2.PointDeRepère, Rayon)
                     Rep1 = New ObjetRepéré
                     Rep2 = New ObjetRepéré
                 End If
@@ -192,7 +192,7 @@ Partial Public Class FeuilleDessin
             Case 1
                 Dim Loc As ObjetRepéré
                 Loc = ModuleGéométrie.Repère(Pclick, Nothing, Nothing, Nothing, Ellipses, Nothing, Nothing, Nothing, "", 0)
-                If Loc.EntitéGéométrique = "Ellipse" Then Ellipse1 = CType(Ellipses(Loc.Indice), Ellipse)
+                If Loc.EntitéGéométrique = "Ellipse" Then Ellipse1 = Ellipses(Loc.Indice)
             Case 2
                 If Rep1.EntitéGéométrique <> "Droite" Then
                     Rep1 = ModuleGéométrie.Repère(Pclick, Nothing, Droites, Nothing, Nothing, Nothing, Nothing, Nothing, "", 0)
@@ -262,12 +262,12 @@ Partial Public Class FeuilleDessin
                         ' With radius 5, a click 6 away and the ellipse point 3 away, the radius
                         ' becomes 10.
                         Rayon = Ellipses(Rep1.Indice).Rayon * DistPP(Point1, Ellipses(Rep1.Indice).Centre) / DistPP(Ellipses(Rep1.Indice).Pointu(Ellipses(Rep1.Indice).Upoint(Point1)), Ellipses(Rep1.Indice).Centre)
-                        Dim Ellipse2 As Ellipse = CType(Ellipses(Rep1.Indice), Ellipse)
+                        Dim Ellipse2 As Ellipse = Ellipses(Rep1.Indice)
                         Ellipse2.Rayon = Rayon
                         Voir(Ellipse2)
                         Voir(Point1)
                     Else
-                        Ellipse1 = CType(Ellipses(Rep1.Indice), Ellipse)
+                        Ellipse1 = Ellipses(Rep1.Indice)
                         Rayon = Math.Abs(Numcara(TextBox1.Text))
                         Ellipse1.Rayon = Rayon
                         Rep1 = New ObjetRepéré
@@ -317,7 +317,7 @@ Partial Public Class FeuilleDessin
                     If Distance = 0 Then
                         Courbe1 = New Courbe
                     Else
-                        Courbe1 = CourbeParallèle(CType(Courbes(Rep1.Indice), Courbe), Distance)
+                        Courbe1 = CourbeParallèle(Courbes(Rep1.Indice), Distance)
                         Rep1 = New ObjetRepéré
                     End If
                 End If

@@ -284,26 +284,26 @@ Partial Public Class FeuilleDessin
         ' nothing is drawn.
         Select Case Entité.GetType.ToString
             Case "DESSIN.ModuleGéométrie+Po1"
-                Me.DessinePoint(CType(Entité, Po1), Graphique, False)
-                Me.DessinePoint(CType(Entité, Po1), GraphLoupe, True)
+                Me.DessinePoint(Entité, Graphique, False)
+                Me.DessinePoint(Entité, GraphLoupe, True)
             Case "DESSIN.ModuleGéométrie+Droite"
-                Me.DessineDroite(CType(Entité, Droite), Graphique, False)
-                Me.DessineDroite(CType(Entité, Droite), GraphLoupe, True)
+                Me.DessineDroite(Entité, Graphique, False)
+                Me.DessineDroite(Entité, GraphLoupe, True)
             Case "DESSIN.ModuleGéométrie+Cercle"
-                Me.DessineCercle(CType(Entité, Cercle), Graphique, False)
-                Me.DessineCercle(CType(Entité, Cercle), GraphLoupe, True)
+                Me.DessineCercle(Entité, Graphique, False)
+                Me.DessineCercle(Entité, GraphLoupe, True)
             Case "DESSIN.ModuleGéométrie+Ellipse"
-                Me.DessineEllipse(CType(Entité, Ellipse), Graphique, False)
-                Me.DessineEllipse(CType(Entité, Ellipse), GraphLoupe, True)
+                Me.DessineEllipse(Entité, Graphique, False)
+                Me.DessineEllipse(Entité, GraphLoupe, True)
             Case "DESSIN.ModuleGéométrie+Courbe"
-                Me.DessineCourbe(CType(Entité, Courbe), Graphique, False)
-                Me.DessineCourbe(CType(Entité, Courbe), GraphLoupe, True)
+                Me.DessineCourbe(Entité, Graphique, False)
+                Me.DessineCourbe(Entité, GraphLoupe, True)
             Case "DESSIN.ModuleGéométrie+Cote"
-                Me.DessineCote(CType(Entité, Cote), Graphique, False)
-                Me.DessineCote(CType(Entité, Cote), GraphLoupe, True)
+                Me.DessineCote(Entité, Graphique, False)
+                Me.DessineCote(Entité, GraphLoupe, True)
             Case "DESSIN.ModuleGéométrie+Texte"
-                Me.DessineTexte(CType(Entité, Texte), Graphique, False)
-                Me.DessineTexte(CType(Entité, Texte), GraphLoupe, True)
+                Me.DessineTexte(Entité, Graphique, False)
+                Me.DessineTexte(Entité, GraphLoupe, True)
         End Select
     End Sub
 

@@ -507,10 +507,10 @@ Partial Public Class FeuilleDessin
             ' Both angles are negated and converted to degrees because DrawArc measures clockwise
             ' in degrees while u is counterclockwise in radians. For example, u0=π/2 starts the
             ' arc at -90°, straight up on screen.
-            Graphique.DrawArc(StyleCercle, x1, y1, diam1, diam2, -CSng((Crcl.u0 * 180 / Pi)), -CSng(((Crcl.u1 - Crcl.u0) * 180 / Pi)))
+            Graphique.DrawArc(StyleCercle, x1, y1, diam1, diam2, -CSng(Crcl.u0 * 180 / Pi), -CSng((Crcl.u1 - Crcl.u0) * 180 / Pi))
         Else
             StyleCercle.Width = (Crcl.Largeur / FacteurEpais)
-            Graphique.DrawArc(StyleCercle, x1, y1, diam1, diam2, -CSng((Crcl.u0 * 180 / Pi)), -CSng(((Crcl.u1 - Crcl.u0) * 180 / Pi)))
+            Graphique.DrawArc(StyleCercle, x1, y1, diam1, diam2, -CSng(Crcl.u0 * 180 / Pi), -CSng((Crcl.u1 - Crcl.u0) * 180 / Pi))
         End If
         StyleCercle.Dispose()
 

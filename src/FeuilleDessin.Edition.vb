@@ -48,14 +48,14 @@ Partial Public Class FeuilleDessin
             If Rep2.EntitéGéométrique = "Rien" And Rep1.EntitéGéométrique <> "Droite" Then Rep2 = Nothing : Exit Sub
 
             If Rep1.EntitéGéométrique = "Droite" Then
-                D = CType(Droites.Item(Rep1.Indice), Droite)
+                D = Droites.Item(Rep1.Indice)
                 uRep1 = D.Upoint(Rep1.PointDeRepère)
                 Select Case Rep2.EntitéGéométrique
-                    Case "Point" : NewP = ProjectPointDroite(CType(Points.Item(Rep2.Indice), Po1), D, True)
-                    Case "Droite" : NewP = Intersect2Drt(CType(Droites.Item(Rep2.Indice), Droite), D)
-                    Case "Cercle" : NewP = IntersectionDroiteCercle(Pclick, D, CType(Cercles.Item(Rep2.Indice), Cercle))
-                    Case "Ellipse" : NewP = IntersectionDroiteEllipse(Pclick, D, CType(Ellipses.Item(Rep2.Indice), Ellipse))
-                    Case "Courbe" : NewP = IntersectionDroiteCourbe(Pclick, D, CType(Courbes.Item(Rep2.Indice), Courbe))
+                    Case "Point" : NewP = ProjectPointDroite(Points.Item(Rep2.Indice), D, True)
+                    Case "Droite" : NewP = Intersect2Drt(Droites.Item(Rep2.Indice), D)
+                    Case "Cercle" : NewP = IntersectionDroiteCercle(Pclick, D, Cercles.Item(Rep2.Indice))
+                    Case "Ellipse" : NewP = IntersectionDroiteEllipse(Pclick, D, Ellipses.Item(Rep2.Indice))
+                    Case "Courbe" : NewP = IntersectionDroiteCourbe(Pclick, D, Courbes.Item(Rep2.Indice))
                 End Select
                 ' A result at the origin counts as no limit found, and the line is cut at the
                 ' click point instead. A real intersection at exactly (0,0) is treated the same
@@ -85,14 +85,14 @@ Partial Public Class FeuilleDessin
             End If
             If Rep1.EntitéGéométrique = "Courbe" Then
 
-                NewD = CType(Courbes.Item(Rep1.Indice), Courbe)
+                NewD = Courbes.Item(Rep1.Indice)
                 uRep1 = NewD.UPoint(Rep1.PointDeRepère)
                 Select Case Rep2.EntitéGéométrique
-                    Case "Point" : NewP = ProjectPointCourbe(CType(Points.Item(Rep2.Indice), Po1), NewD)
-                    Case "Droite" : NewP = IntersectionDroiteCourbe(Pclick, CType(Droites.Item(Rep2.Indice), Droite), NewD)
-                    Case "Cercle" : NewP = IntersectionCercleCourbe(Pclick, CType(Cercles.Item(Rep2.Indice), Cercle), NewD)
-                    Case "Ellipse" : NewP = IntersectionEllipseCourbe(Pclick, CType(Ellipses.Item(Rep2.Indice), Ellipse), NewD)
-                    Case "Courbe" : NewP = Intersection2Courbes(Pclick, NewD, CType(Courbes.Item(Rep2.Indice), Courbe))
+                    Case "Point" : NewP = ProjectPointCourbe(Points.Item(Rep2.Indice), NewD)
+                    Case "Droite" : NewP = IntersectionDroiteCourbe(Pclick, Droites.Item(Rep2.Indice), NewD)
+                    Case "Cercle" : NewP = IntersectionCercleCourbe(Pclick, Cercles.Item(Rep2.Indice), NewD)
+                    Case "Ellipse" : NewP = IntersectionEllipseCourbe(Pclick, Ellipses.Item(Rep2.Indice), NewD)
+                    Case "Courbe" : NewP = Intersection2Courbes(Pclick, NewD, Courbes.Item(Rep2.Indice))
 
                 End Select
                 Up = NewD.UPoint(NewP)
@@ -103,11 +103,11 @@ Partial Public Class FeuilleDessin
                 If Up <= uRep1 Then
                     Dim NewP1 As Po1 = NewD.PointU(Up)
                     C0.Ajouter(NewP1.Coor)
-                    For N = CType(Int(Up) + 2, Integer) To NewD.Longueur
+                    For N = Int(Up) + 2 To NewD.Longueur
                         C0.Ajouter(NewD.Indice(N))
                     Next
                 Else
-                    For N = 1 To CType(Int(Up) + 1, Integer)
+                    For N = 1 To Int(Up) + 1
                         C0.Ajouter(NewD.Indice(N))
                     Next
                     Dim NewP1 As Po1 = NewD.PointU(Up)
@@ -131,24 +131,24 @@ Partial Public Class FeuilleDessin
             Rep3 = Repère(Pclick, Points, Droites, Cercles, Ellipses, Courbes, Nothing, Nothing, Rep1.EntitéGéométrique, Rep1.Indice)
             If Rep3.EntitéGéométrique = "Rien" Then Rep3 = Nothing : Exit Sub
             If Rep1.EntitéGéométrique = "Cercle" Then
-                C = CType(Cercles.Item(Rep1.Indice), Cercle)
+                C = Cercles.Item(Rep1.Indice)
                 uRep1 = C.Upoint(Rep1.PointDeRepère)
                 Select Case Rep2.EntitéGéométrique
-                    Case "Point" : NewP = ProjectPointCercle(CType(Points.Item(Rep2.Indice), Po1), C)
+                    Case "Point" : NewP = ProjectPointCercle(Points.Item(Rep2.Indice), C)
                     ' For circles and ellipses, the point picked on the limit entity chooses among
                     ' several intersections. Lines and curves use the click point instead.
-                    Case "Droite" : NewP = IntersectionDroiteCercle(Rep2.PointDeRepère, CType(Droites.Item(Rep2.Indice), Droite), C)
-                    Case "Cercle" : NewP = Intersection2Cercles(Rep2.PointDeRepère, CType(Cercles.Item(Rep2.Indice), Cercle), C)
-                    Case "Ellipse" : NewP = IntersectionCercleEllipse(Rep2.PointDeRepère, C, CType(Ellipses.Item(Rep2.Indice), Ellipse))
-                    Case "Courbe" : NewP = IntersectionCercleCourbe(Rep2.PointDeRepère, C, CType(Courbes.Item(Rep2.Indice), Courbe))
+                    Case "Droite" : NewP = IntersectionDroiteCercle(Rep2.PointDeRepère, Droites.Item(Rep2.Indice), C)
+                    Case "Cercle" : NewP = Intersection2Cercles(Rep2.PointDeRepère, Cercles.Item(Rep2.Indice), C)
+                    Case "Ellipse" : NewP = IntersectionCercleEllipse(Rep2.PointDeRepère, C, Ellipses.Item(Rep2.Indice))
+                    Case "Courbe" : NewP = IntersectionCercleCourbe(Rep2.PointDeRepère, C, Courbes.Item(Rep2.Indice))
                 End Select
                 uRep2 = C.Upoint(NewP)
                 Select Case Rep3.EntitéGéométrique
-                    Case "Point" : NewP = ProjectPointCercle(CType(Points.Item(Rep3.Indice), Po1), C)
-                    Case "Droite" : NewP = IntersectionDroiteCercle(Rep3.PointDeRepère, CType(Droites.Item(Rep3.Indice), Droite), C)
-                    Case "Cercle" : NewP = Intersection2Cercles(Rep3.PointDeRepère, CType(Cercles.Item(Rep3.Indice), Cercle), C)
-                    Case "Ellipse" : NewP = IntersectionCercleEllipse(Rep3.PointDeRepère, C, CType(Ellipses.Item(Rep3.Indice), Ellipse))
-                    Case "Courbe" : NewP = IntersectionCercleCourbe(Rep3.PointDeRepère, C, CType(Courbes.Item(Rep3.Indice), Courbe))
+                    Case "Point" : NewP = ProjectPointCercle(Points.Item(Rep3.Indice), C)
+                    Case "Droite" : NewP = IntersectionDroiteCercle(Rep3.PointDeRepère, Droites.Item(Rep3.Indice), C)
+                    Case "Cercle" : NewP = Intersection2Cercles(Rep3.PointDeRepère, Cercles.Item(Rep3.Indice), C)
+                    Case "Ellipse" : NewP = IntersectionCercleEllipse(Rep3.PointDeRepère, C, Ellipses.Item(Rep3.Indice))
+                    Case "Courbe" : NewP = IntersectionCercleCourbe(Rep3.PointDeRepère, C, Courbes.Item(Rep3.Indice))
                 End Select
                 uRep3 = C.Upoint(NewP)
                 ' An angle of exactly -π/2 is moved up by 2π to 3π/2, so it compares on the same
@@ -201,23 +201,23 @@ Partial Public Class FeuilleDessin
             End If
             If Rep1.EntitéGéométrique = "Ellipse" Then
 
-                E = CType(Ellipses.Item(Rep1.Indice), Ellipse)
+                E = Ellipses.Item(Rep1.Indice)
                 uRep1 = E.Upoint(Rep1.PointDeRepère)
                 Select Case Rep2.EntitéGéométrique
-                    Case "Point" : NewP = ProjectPointEllipse(CType(Points.Item(Rep2.Indice), Po1), E)
-                    Case "Droite" : NewP = IntersectionDroiteEllipse(Rep2.PointDeRepère, CType(Droites.Item(Rep2.Indice), Droite), E)
-                    Case "Cercle" : NewP = IntersectionCercleEllipse(Rep2.PointDeRepère, CType(Cercles.Item(Rep2.Indice), Cercle), E)
-                    Case "Ellipse" : NewP = Intersection2Ellipses(Rep2.PointDeRepère, E, CType(Ellipses.Item(Rep2.Indice), Ellipse))
-                    Case "Courbe" : NewP = IntersectionEllipseCourbe(Rep2.PointDeRepère, E, CType(Courbes.Item(Rep2.Indice), Courbe))
+                    Case "Point" : NewP = ProjectPointEllipse(Points.Item(Rep2.Indice), E)
+                    Case "Droite" : NewP = IntersectionDroiteEllipse(Rep2.PointDeRepère, Droites.Item(Rep2.Indice), E)
+                    Case "Cercle" : NewP = IntersectionCercleEllipse(Rep2.PointDeRepère, Cercles.Item(Rep2.Indice), E)
+                    Case "Ellipse" : NewP = Intersection2Ellipses(Rep2.PointDeRepère, E, Ellipses.Item(Rep2.Indice))
+                    Case "Courbe" : NewP = IntersectionEllipseCourbe(Rep2.PointDeRepère, E, Courbes.Item(Rep2.Indice))
                 End Select
                 uRep2 = E.Upoint(NewP)
 
                 Select Case Rep3.EntitéGéométrique
-                    Case "Point" : NewP = ProjectPointEllipse(CType(Points.Item(Rep3.Indice), Po1), E)
-                    Case "Droite" : NewP = IntersectionDroiteEllipse(Rep3.PointDeRepère, CType(Droites.Item(Rep3.Indice), Droite), E)
-                    Case "Cercle" : NewP = IntersectionCercleEllipse(Rep3.PointDeRepère, CType(Cercles.Item(Rep3.Indice), Cercle), E)
-                    Case "Ellipse" : NewP = Intersection2Ellipses(Rep3.PointDeRepère, E, CType(Ellipses.Item(Rep3.Indice), Ellipse))
-                    Case "Courbe" : NewP = IntersectionEllipseCourbe(Rep3.PointDeRepère, E, CType(Courbes.Item(Rep3.Indice), Courbe))
+                    Case "Point" : NewP = ProjectPointEllipse(Points.Item(Rep3.Indice), E)
+                    Case "Droite" : NewP = IntersectionDroiteEllipse(Rep3.PointDeRepère, Droites.Item(Rep3.Indice), E)
+                    Case "Cercle" : NewP = IntersectionCercleEllipse(Rep3.PointDeRepère, Cercles.Item(Rep3.Indice), E)
+                    Case "Ellipse" : NewP = Intersection2Ellipses(Rep3.PointDeRepère, E, Ellipses.Item(Rep3.Indice))
+                    Case "Courbe" : NewP = IntersectionEllipseCourbe(Rep3.PointDeRepère, E, Courbes.Item(Rep3.Indice))
                 End Select
                 uRep3 = E.Upoint(NewP)
                 ' The same angle rules as for the circle apply to the ellipse parameter.

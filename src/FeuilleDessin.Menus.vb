@@ -354,14 +354,14 @@ Partial Public Class FeuilleDessin
 		Dim ModePoint As String
 		ModePoint = Méthode(MenuPoint)
 		' A point is snapped to existing objects by RepèrePoint.
-		If ModePoint = CStr(1) Then
+		If ModePoint = "1" Then
 			Point1 = RepèrePoint(Pclick, Points, Droites, Cercles, Ellipses, Courbes, True)
 		Else
-			If ModePoint = CStr(2) Then
+			If ModePoint = "2" Then
 				' The raw click position is used as is.
 				Point1 = Pclick
 			Else
-				If ModePoint = CStr(3) Then
+				If ModePoint = "3" Then
 					' Typed entry fills X first, then Y, using zero as the mark of a coordinate
 					' not yet entered. Typing 0 for X therefore leaves X at zero, and the next
 					' entry goes to X again. Once both are non-zero, further entries change
@@ -375,18 +375,18 @@ Partial Public Class FeuilleDessin
 					End If
 				Else
 					' X comes from the text box and Y from the click.
-					If ModePoint = CStr(4) Then
+					If ModePoint = "4" Then
 						Abscisse = Numcara(TextBox1.Text)
 						Point1.X = Abscisse
 						Point1.Y = Pclick.Y
 					Else
 						' Y comes from the text box and X from the click.
-						If ModePoint = CStr(5) Then
+						If ModePoint = "5" Then
 							Ordonnée = Numcara(TextBox1.Text)
 							Point1.X = Pclick.X
 							Point1.Y = Ordonnée
 						Else
-							If ModePoint = CStr(6) Then
+							If ModePoint = "6" Then
 								' Only Droites is passed, so only a line can be picked in this
 								' method. The other picking branches likewise pass just the
 								' collection they need.
@@ -394,33 +394,33 @@ Partial Public Class FeuilleDessin
 								If RepèreX.EntitéGéométrique = "Droite" Then
 									' Indice is used as the key into a Visual Basic Collection,
 									' which counts from 1.
-									Point1 = ProjectPointDroite(Pclick, CType(Droites.Item(RepèreX.Indice), Droite), False)
+									Point1 = ProjectPointDroite(Pclick, Droites.Item(RepèreX.Indice), False)
 								End If
 							Else
-								If ModePoint = CStr(7) Then
+								If ModePoint = "7" Then
 									RepèreX = Repère(Pclick, Nothing, Nothing, Cercles, Nothing, Nothing, Nothing, Nothing, "", 0)
 									If RepèreX.EntitéGéométrique = "Cercle" Then
-										Point1 = ProjectPointCercle(Pclick, CType(Cercles.Item(RepèreX.Indice), Cercle))
+										Point1 = ProjectPointCercle(Pclick, Cercles.Item(RepèreX.Indice))
 									End If
 								Else
-									If ModePoint = CStr(8) Then
+									If ModePoint = "8" Then
 										RepèreX = Repère(Pclick, Nothing, Nothing, Nothing, Ellipses, Nothing, Nothing, Nothing, "", 0)
 										If RepèreX.EntitéGéométrique = "Ellipse" Then
-											Point1 = ProjectPointEllipse(Pclick, CType(Ellipses.Item(RepèreX.Indice), Ellipse))
+											Point1 = ProjectPointEllipse(Pclick, Ellipses.Item(RepèreX.Indice))
 										End If
 									Else
-										If ModePoint = CStr(9) Then
+										If ModePoint = "9" Then
 											RepèreX = Repère(Pclick, Nothing, Nothing, Nothing, Nothing, Courbes, Nothing, Nothing, "", 0)
 											If RepèreX.EntitéGéométrique = "Courbe" Then
-												Point1 = ProjectPointCourbe(Pclick, CType(Courbes.Item(RepèreX.Indice), Courbe))
+												Point1 = ProjectPointCourbe(Pclick, Courbes.Item(RepèreX.Indice))
 											End If
 										Else
-											If ModePoint = CStr(10) Then
+											If ModePoint = "10" Then
 												' RepèreIntersection searches lines, circles,
 												' ellipses and curves together.
 												Point1 = RepèreIntersection(Pclick, Droites, Cercles, Ellipses, Courbes)
 											Else
-												If ModePoint = CStr(11) Then
+												If ModePoint = "11" Then
 													RepèreX = Repère(Pclick, Nothing, Nothing, Cercles, Nothing, Nothing, Nothing, Nothing, "", 0)
 													If RepèreX.EntitéGéométrique = "Cercle" Then
 														' The .Centre call on the collection item is
@@ -428,10 +428,10 @@ Partial Public Class FeuilleDessin
 														Point1 = Cercles.Item(RepèreX.Indice).Centre
 													End If
 												Else
-													If ModePoint = CStr(12) Then
+													If ModePoint = "12" Then
 														RepèreX = Repère(Pclick, Nothing, Droites, Nothing, Nothing, Nothing, Nothing, Nothing, "", 0)
 														If RepèreX.EntitéGéométrique = "Droite" Then
-															Point1 = MilieuDroite(CType(Droites.Item(RepèreX.Indice), Droite))
+															Point1 = MilieuDroite(Droites.Item(RepèreX.Indice))
 														End If
 													End If
 												End If

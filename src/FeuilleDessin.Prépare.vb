@@ -24,7 +24,7 @@ Partial Public Class FeuilleDessin
                 ' zero-based, hence the minus one. For example, method 3 labels the prompt with
                 ' MenuItems(2). Méthode must return a value from 1 to the item count, or the index
                 ' is out of range.
-                BarreEtat.Panels(0).Text = " POINT : " & Me.MenuPoint.MenuItems(CInt(CDbl(Méthode(MenuPoint)) - 1)).Text
+                BarreEtat.Panels(0).Text = " POINT : " & Me.MenuPoint.MenuItems(CInt(Méthode(MenuPoint)) - 1).Text
                 Select Case Méthode(MenuPoint)
                     Case 1 'Implicite 
                     Case 2 'Coordonnées Relative 
@@ -83,7 +83,7 @@ Partial Public Class FeuilleDessin
                 End Select
             Case "Droite" 'droite( L#Ix#Iy#Ia#Id#Id#Ir2#Ir2#Iè)
                 Me.PictureBox1.ContextMenu = MenuDroite
-                BarreEtat.Panels(0).Text = " DROITE : " & Me.MenuDroite.MenuItems(CInt(CDbl(Méthode(MenuDroite)) - 1)).Text
+                BarreEtat.Panels(0).Text = " DROITE : " & Me.MenuDroite.MenuItems(CInt(Méthode(MenuDroite)) - 1).Text
                 Select Case Méthode(MenuDroite)
                     Case 1 'Implicite
                     Case 2 'Coordonnées Relatives 
@@ -129,7 +129,7 @@ Partial Public Class FeuilleDessin
                 End Select
             Case "Cercle" 'rayon()Centre()Rep1# Rep2#(chaîne)#Ia#
                 Me.PictureBox1.ContextMenu = MenuCercle
-                BarreEtat.Panels(0).Text = " CERCLE : " & Me.MenuCercle.MenuItems(CInt(CDbl(Méthode(MenuCercle)) - 1)).Text
+                BarreEtat.Panels(0).Text = " CERCLE : " & Me.MenuCercle.MenuItems(CInt(Méthode(MenuCercle)) - 1).Text
                 Select Case Méthode(MenuCercle)
                     Case 1 'Implicite 
                     Case 2 'Centre Rayon 
@@ -176,7 +176,7 @@ Partial Public Class FeuilleDessin
                 End Select
             Case "Ellipse" '1Centre()Rep1#Rep2#Ia#..(chaîne)#chaine
                 Me.PictureBox1.ContextMenu = MenuEllipse
-                BarreEtat.Panels(0).Text = " ELLIPSE : " & Me.MenuEllipse.MenuItems(CInt(CDbl(Méthode(MenuEllipse)) - 1)).Text
+                BarreEtat.Panels(0).Text = " ELLIPSE : " & Me.MenuEllipse.MenuItems(CInt(Méthode(MenuEllipse)) - 1).Text
                 Select Case Méthode(MenuEllipse)
                     Case 1 'Implicite 
                     Case 2 'Centre Rayon ou Angle 
@@ -219,7 +219,7 @@ Partial Public Class FeuilleDessin
                 End Select
             Case "Courbe" ' Courbe(T#TA#TR#TD#Chaîne#Chaîne#Chaine#AngleM 
                 Me.PictureBox1.ContextMenu = MenuCourbe
-                BarreEtat.Panels(0).Text = " COURBE : " & Me.MenuCourbe.MenuItems(CInt(CDbl(Méthode(MenuCourbe)) - 1)).Text
+                BarreEtat.Panels(0).Text = " COURBE : " & Me.MenuCourbe.MenuItems(CInt(Méthode(MenuCourbe)) - 1).Text
                 Select Case Méthode(MenuCourbe)
                     Case 1 'Implicite 
                     Case 2 'Lieu de points 

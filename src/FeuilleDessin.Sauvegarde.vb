@@ -255,7 +255,7 @@ Partial Public Class FeuilleDessin
 
         If [OR].EntitéGéométrique = "Point" Then
             ' Indice is used as the key of a Collection, whose indexes start at 1.
-            Pt = CType(Points([OR].Indice), Po1) : Voir(Pt)
+            Pt = Points([OR].Indice) : Voir(Pt)
             Espionner("POINT n°" & [OR].Indice & " (sur " & Points.Count & ")")
             ' "0.##" keeps at most two decimals, so 3.14159 shows as "3.14".
             Espionner("     X = " & Format$(Pt.X, "0.##"))
@@ -270,7 +270,7 @@ Partial Public Class FeuilleDessin
         End If
 
         If [OR].EntitéGéométrique = "Droite" Then
-            Dr = CType(Droites([OR].Indice), Droite) : Voir(Dr)
+            Dr = Droites([OR].Indice) : Voir(Dr)
             Espionner("DROITE n°" & [OR].Indice & " (sur " & Droites.Count & ")")
             Espionner("Premier point")
             Espionner("     X = " & Format$(Dr.Pt0.X, "0.##"))
@@ -291,7 +291,7 @@ Partial Public Class FeuilleDessin
         End If
 
         If [OR].EntitéGéométrique = "Cercle" Then
-            Cr = CType(Cercles([OR].Indice), Cercle) : Voir(Cr)
+            Cr = Cercles([OR].Indice) : Voir(Cr)
             Espionner("CERCLE n°" & [OR].Indice & " (sur " & Cercles.Count & ")")
             Espionner("Centre")
             Espionner("     X = " & Format$(Cr.Centre.X, "0.##"))
