@@ -35,8 +35,7 @@ Partial Public Class FeuilleDessin
                     If Not Ancien Then
                         ' The snapshot of the sheet is pushed before the new item is added, so
                         ' undo restores the state without it.
-                        Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                        Plans.Add(p) ' l'état antérieur de la feuille
+                        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                         Points.Add(Point1) ' Le point défini est stocké dans la collection Points
                         PictureBox1.Refresh()
                         If Loupe1.Visible Then
@@ -64,8 +63,7 @@ Partial Public Class FeuilleDessin
                         Next
                     End If
                     If Not Ancien Then
-                        Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                        Plans.Add(p) ' l'état antérieur de la feuille
+                        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                         Droites.Add(Droite1) ' Le droite définie est stockée dans la collection Droites
                         PictureBox1.Refresh()
                         If Loupe1.Visible Then
@@ -88,8 +86,7 @@ Partial Public Class FeuilleDessin
                         Next
                     End If
                     If Not Ancien Then
-                        Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                        Plans.Add(p) ' l'état antérieur de la feuille
+                        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                         Cercles.Add(Cercle1) ' Le cercle défini est stocké dans la collection Cercles
                         PictureBox1.Refresh()
                         If Loupe1.Visible Then
@@ -112,8 +109,7 @@ Partial Public Class FeuilleDessin
                         Next
                     End If
                     If Not Ancien Then
-                        Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                        Plans.Add(p) ' l'état antérieur de la feuille
+                        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                         Ellipses.Add(Ellipse1) ' L'ellipse définie est stockée dans la collection Ellipses
                         PictureBox1.Refresh()
                         If Loupe1.Visible Then
@@ -127,8 +123,7 @@ Partial Public Class FeuilleDessin
                 DefCourbe()
                 ' A curve is stored only once it has a positive length.
                 If Courbe1.Longueur > 0 Then
-                    Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                    Plans.Add(p) ' l'état antérieur de la feuille
+                    Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                     Courbes.Add(Courbe1) ' La courbe définie est stockée dans la collection Courbes
                     PictureBox1.Refresh()
                     If Loupe1.Visible Then
@@ -142,8 +137,7 @@ Partial Public Class FeuilleDessin
                 ' Validation is set by DefCote only when a dimension is complete; it is cleared
                 ' after storing so the next dimension starts fresh.
                 If Validation Then
-                    Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                    Plans.Add(p) ' l'état antérieur de la feuille
+                    Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                     Cotes.Add(Cote1) ' La cote définie est stockée dans la collection Cotes
                     PictureBox1.Refresh()
                     If Loupe1.Visible Then
@@ -156,8 +150,7 @@ Partial Public Class FeuilleDessin
             Case "Texte" ' attente du texte ...
                 ' The snapshot is pushed before DefTexte, so it is stored even when no text
                 ' results.
-                Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(p) ' l'état antérieur de la feuille
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                 'Du texte peut etre déterminé dans la fonction
                 DefTexte()
                 If Texte1.Chaine <> "" Then
@@ -179,12 +172,10 @@ Partial Public Class FeuilleDessin
                 Tourner()
                 Prépare()
             Case "Trait"
-                Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(p) ' l'état antérieur de la feuille
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                 Repasser()
             Case "Effacer"
-                Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(p) ' l'état antérieur de la feuille
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                 ' The erase context menu is attached to the drawing before Effacer runs.
                 PictureBox1.ContextMenu = MenuEffacer
                 Effacer()
@@ -279,8 +270,7 @@ Partial Public Class FeuilleDessin
                     End If
                     ' The undo snapshot is taken only when an arc is actually built, just before
                     ' the sheet changes.
-                    Dim p = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                    Plans.Add(p) ' l'état antérieur de la feuille
+                    Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)) ' l'état antérieur de la feuille
                     ' The arc takes the first picked line's colour, style and width.
                     Arc.Couleur = Droite1.Couleur
                     Arc.Style = Droite1.Style

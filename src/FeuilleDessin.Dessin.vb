@@ -333,8 +333,7 @@ Partial Public Class FeuilleDessin
     Private Sub MnuSupEllipses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSupEllipses.Click
         ' The state is saved before clearing, so the ellipses survive only in the last Plan added
         ' to Plans.
-        Dim Plan As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-        Plans.Add(Plan, , , )
+        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
         Ellipses = New Collection 'une seule ligne ... admirable !.
         Me.PictureBox1.Refresh()
         ' The magnifier is repainted only when shown.
@@ -342,8 +341,7 @@ Partial Public Class FeuilleDessin
     End Sub
 
     Private Sub MnuSupCourbes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSupCourbes.Click
-        Dim Plan As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-        Plans.Add(Plan, , , )
+        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
         Courbes = New Collection
         Me.PictureBox1.Refresh()
         If Loupe1.Visible Then Loupe1.Refresh()

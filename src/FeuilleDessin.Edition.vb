@@ -24,9 +24,6 @@ Partial Public Class FeuilleDessin
         Dim NewP As Po1
         Dim Up As Double, uRep1 As Double, uRep2 As Double, uRep3 As Double
 
-        Dim IndP As Plan
-        Dim IndP2 As Plan
-
         BarreEtat.Panels(0).Text = "LIMITER"
         ' Limiter runs once per click. An empty Rep1 means this is the first pick, the entity to
         ' trim. Points are not offered here, so a point is never trimmed.
@@ -71,8 +68,7 @@ Partial Public Class FeuilleDessin
                 End If
                 ' The undo snapshot is pushed before the edited entity is put back in its
                 ' collection.
-                IndP = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(IndP)
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
                 ' Remove then Add moves the trimmed entity to the end of its collection. Later
                 ' entities shift down one index, so stored indices become stale.
                 Droites.Remove(Rep1.Indice)
@@ -118,8 +114,7 @@ Partial Public Class FeuilleDessin
                 C0.Couleur = NewD.Couleur
                 C0.Largeur = NewD.Largeur
                 C0.Style = NewD.Style
-                IndP2 = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(IndP2)
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
                 Courbes.Remove(Rep1.Indice)
                 Courbes.Add(C0)
                 Rep1 = Nothing
@@ -188,8 +183,7 @@ Partial Public Class FeuilleDessin
                 End If
                 ' An arc never spans more than one full turn.
                 If C.u1 - C.u0 > 6.28318530717958 Then C.u1 = C.u1 - 6.28318530717958
-                IndP = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(IndP)
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
                 Cercles.Remove(Rep1.Indice)
                 Cercles.Add(C)
                 Rep1 = Nothing
@@ -248,8 +242,7 @@ Partial Public Class FeuilleDessin
                     E.u1 = uRep2 + 6.28318530717958
                 End If
                 If E.u1 - E.u0 > 6.28318530717958 Then E.u1 = E.u1 - 6.28318530717958
-                IndP2 = New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(IndP2)
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
                 Ellipses.Remove(Rep1.Indice)
                 Ellipses.Add(E)
                 Rep1 = Nothing

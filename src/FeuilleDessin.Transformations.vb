@@ -29,8 +29,7 @@ Partial Public Class FeuilleDessin
             If Rep1.Indice = 0 Then
                 ' The snapshot goes into Plans before anything changes, so undo returns the sheet
                 ' to its state before this rotation.
-                Dim Memo As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(Memo)
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
 
                 ' The angle is read from TextBox1 on every click, so editing the box changes the
                 ' angle for the next shapes.
@@ -145,8 +144,7 @@ Partial Public Class FeuilleDessin
         Else
             If Rep1.Indice = 0 Then
                 ' The snapshot for undo is taken before the shape is moved.
-                Dim Memo As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-                Plans.Add(Memo)
+                Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
                 Rep1 = Repère(Pclick, Points, Droites, Cercles, Ellipses, Courbes, Nothing, Nothing, "", 0)
                 Select Case Rep1.EntitéGéométrique
                     Case "Point"
@@ -212,8 +210,7 @@ Partial Public Class FeuilleDessin
     Private Sub MnuSupPoints_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuSupPoints.Click
         ' The snapshot is taken before the collection is replaced by an empty one, so the cleared
         ' points can be restored by undo.
-        Dim Memo As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-        Plans.Add(Memo)
+        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
         Points = New Collection
 
         PictureBox1.Refresh()
@@ -222,24 +219,21 @@ Partial Public Class FeuilleDessin
 
     End Sub
     Private Sub MnuSupDroites_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuSupDroites.Click
-        Dim Memo As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-        Plans.Add(Memo)
+        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
         Droites = New Collection
         PictureBox1.Refresh()
         If Loupe1.Visible Then Loupe1.Refresh()
     End Sub
 
     Private Sub MnuSupCercles_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuSupCercles.Click
-        Dim Memo As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-        Plans.Add(Memo)
+        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
         Cercles = New Collection
         PictureBox1.Refresh()
         If Loupe1.Visible Then Loupe1.Refresh()
     End Sub
 
     Private Sub MnuSupCotes_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuSupCotes.Click
-        Dim Memo As New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes)
-        Plans.Add(Memo)
+        Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
         Cotes = New Collection
         PictureBox1.Refresh()
         If Loupe1.Visible Then Loupe1.Refresh()
