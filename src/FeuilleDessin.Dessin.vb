@@ -30,31 +30,31 @@ Partial Public Class FeuilleDessin
                         ByVal Txts As Collection)
             Me.Points = New Collection
             For Each Pt As Po1 In Pts
-                Me.Points.Add(Pt, , , )
+                Me.Points.Add(Pt)
             Next
             Me.Droites = New Collection
             For Each Drt As Droite In Drts
-                Me.Droites.Add(Drt, , , )
+                Me.Droites.Add(Drt)
             Next
             Me.Cercles = New Collection
             For Each Crcl As Cercle In Crcls
-                Me.Cercles.Add(Crcl, , , )
+                Me.Cercles.Add(Crcl)
             Next
             Me.Cotes = New Collection
             For Each Cte As Cote In Ctes
-                Me.Cotes.Add(Cte, , , )
+                Me.Cotes.Add(Cte)
             Next
             Me.Ellipses = New Collection
             For Each Lps As Ellipse In Lpss
-                Me.Ellipses.Add(Lps, , , )
+                Me.Ellipses.Add(Lps)
             Next
             Me.Courbes = New Collection
             For Each Crb As Courbe In Crbs
-                Me.Courbes.Add(Crb, , , )
+                Me.Courbes.Add(Crb)
             Next
             Me.Textes = New Collection
             For Each Txt As Texte In Txts
-                Me.Textes.Add(Txt, , , )
+                Me.Textes.Add(Txt)
             Next
         End Sub
     End Structure
