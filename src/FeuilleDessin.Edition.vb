@@ -148,8 +148,8 @@ Partial Public Class FeuilleDessin
                 uRep3 = C.Upoint(NewP)
                 ' An angle of exactly -π/2 is moved up by 2π to 3π/2, so it compares on the same
                 ' side as the other bounds in the tests below.
-                If uRep2 = -1.570796326794895 Then uRep2 = uRep2 + 6.28318530717958
-                If uRep3 = -1.570796326794895 Then uRep3 = uRep3 + 6.28318530717958
+                If uRep2 = -Pi / 2 Then uRep2 = uRep2 + 2 * Pi
+                If uRep3 = -Pi / 2 Then uRep3 = uRep3 + 2 * Pi
                 ' The six tests keep the arc between the two limits that holds the picked point
                 ' uRep1. With uRep1 = 0.5, uRep2 = 1.0 and uRep3 = 0.2, the first test gives u0 =
                 ' 0.2 and u1 = 1.0. When a tie matches none of them, u0 and u1 keep their old
@@ -167,22 +167,22 @@ Partial Public Class FeuilleDessin
                 ' arc runs from 2.0 to about 7.28 and passes 3.0.
                 If uRep1 > uRep2 And uRep2 > uRep3 Then
                     C.u0 = uRep2
-                    C.u1 = uRep3 + 6.28318530717958
+                    C.u1 = uRep3 + 2 * Pi
                 End If
                 If uRep2 > uRep3 And uRep3 > uRep1 Then
                     C.u0 = uRep2
-                    C.u1 = uRep3 + 6.28318530717958
+                    C.u1 = uRep3 + 2 * Pi
                 End If
                 If uRep1 > uRep3 And uRep3 > uRep2 Then
                     C.u0 = uRep3
-                    C.u1 = uRep2 + 6.28318530717958
+                    C.u1 = uRep2 + 2 * Pi
                 End If
                 If uRep3 > uRep2 And uRep2 > uRep1 Then
                     C.u0 = uRep3
-                    C.u1 = uRep2 + 6.28318530717958
+                    C.u1 = uRep2 + 2 * Pi
                 End If
                 ' An arc never spans more than one full turn.
-                If C.u1 - C.u0 > 6.28318530717958 Then C.u1 = C.u1 - 6.28318530717958
+                If C.u1 - C.u0 > 2 * Pi Then C.u1 = C.u1 - 2 * Pi
                 Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
                 Cercles.Remove(Rep1.Indice)
                 Cercles.Add(C)
@@ -215,8 +215,8 @@ Partial Public Class FeuilleDessin
                 End Select
                 uRep3 = E.Upoint(NewP)
                 ' The same angle rules as for the circle apply to the ellipse parameter.
-                If uRep2 = -1.570796326794895 Then uRep2 = uRep2 + 6.28318530717958
-                If uRep3 = -1.570796326794895 Then uRep3 = uRep3 + 6.28318530717958
+                If uRep2 = -Pi / 2 Then uRep2 = uRep2 + 2 * Pi
+                If uRep3 = -Pi / 2 Then uRep3 = uRep3 + 2 * Pi
                 If uRep2 >= uRep1 And uRep3 <= uRep1 Then
                     E.u0 = uRep3
                     E.u1 = uRep2
@@ -227,21 +227,21 @@ Partial Public Class FeuilleDessin
                 End If
                 If uRep1 > uRep2 And uRep2 > uRep3 Then
                     E.u0 = uRep2
-                    E.u1 = uRep3 + 6.28318530717958
+                    E.u1 = uRep3 + 2 * Pi
                 End If
                 If uRep2 > uRep3 And uRep3 > uRep1 Then
                     E.u0 = uRep2
-                    E.u1 = uRep3 + 6.28318530717958
+                    E.u1 = uRep3 + 2 * Pi
                 End If
                 If uRep1 > uRep3 And uRep3 > uRep2 Then
                     E.u0 = uRep3
-                    E.u1 = uRep2 + 6.28318530717958
+                    E.u1 = uRep2 + 2 * Pi
                 End If
                 If uRep3 > uRep2 And uRep2 > uRep1 Then
                     E.u0 = uRep3
-                    E.u1 = uRep2 + 6.28318530717958
+                    E.u1 = uRep2 + 2 * Pi
                 End If
-                If E.u1 - E.u0 > 6.28318530717958 Then E.u1 = E.u1 - 6.28318530717958
+                If E.u1 - E.u0 > 2 * Pi Then E.u1 = E.u1 - 2 * Pi
                 Plans.Add(New Plan(Points, Droites, Cercles, Cotes, Ellipses, Courbes, Textes))
                 Ellipses.Remove(Rep1.Indice)
                 Ellipses.Add(E)

@@ -202,7 +202,7 @@ Partial Public Class FeuilleDessin
 						Input(FichierEntrée, CCote.Cercle.Rayon)
 						CCote.Cercle.u0 = 0
 						' Type 5 is always a full circle: u0 = 0 and u1 = 2π.
-						CCote.Cercle.u1 = 6.28318530717958
+						CCote.Cercle.u1 = 2 * Pi
 					Case 6
 						Input(FichierEntrée, CCote.Cercle.Centre.X)
 						Input(FichierEntrée, CCote.Cercle.Centre.Y)
@@ -342,7 +342,7 @@ Partial Public Class FeuilleDessin
 						Input(FichierEntrée, CCote.Cercle.Centre.Y)
 						Input(FichierEntrée, CCote.Cercle.Rayon)
 						CCote.Cercle.u0 = 0
-						CCote.Cercle.u1 = 6.28318530717958
+						CCote.Cercle.u1 = 2 * Pi
 					Case 6
 						Input(FichierEntrée, CCote.Cercle.Centre.X)
 						Input(FichierEntrée, CCote.Cercle.Centre.Y)
