@@ -9,7 +9,7 @@ Partial Public Class FeuilleDessin
         ' The same shortcut is handled in three KeyDown handlers, so it works whichever control
         ' has focus.
         If e.Control And e.KeyCode = Keys.D Then
-            Marge.Buttons(16).Visible = Not Marge.Buttons(16).Visible
+            BoutonDécoder.Visible = Not BoutonDécoder.Visible
             Marge.Refresh()
         End If
         If e.Shift Then
@@ -23,7 +23,7 @@ Partial Public Class FeuilleDessin
     Private Sub FeuilleDessin_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         If e.Control And e.KeyCode = Keys.D Then
-            Marge.Buttons(16).Visible = Not Marge.Buttons(16).Visible
+            BoutonDécoder.Visible = Not BoutonDécoder.Visible
             Marge.Refresh()
         End If
         If e.Shift Then
@@ -41,7 +41,7 @@ Partial Public Class FeuilleDessin
 
         End If
         If e.Control And e.KeyCode = Keys.D Then
-            Marge.Buttons(16).Visible = Not Marge.Buttons(16).Visible
+            BoutonDécoder.Visible = Not BoutonDécoder.Visible
             Marge.Refresh()
         End If
         If e.Shift Then

@@ -94,7 +94,7 @@ Partial Public Class FeuilleDessin
     End Sub
     Private Sub Loupe1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Loupe1.KeyDown
         If e.Control And e.KeyCode = Keys.D Then
-            Marge.Buttons(16).Visible = Not Marge.Buttons(16).Visible
+            BoutonDécoder.Visible = Not BoutonDécoder.Visible
             Marge.Refresh()
         End If
         ' Only the first Shift press hides the lens. The flag stops key repeats from hiding it
