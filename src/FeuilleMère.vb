@@ -236,8 +236,7 @@ Public Class FeuilleMère
                 'Traitement du fichier choisie
                 'Vérification qu' il existe
                 If (Dir(.FileName) = "") Then
-                    ' Style 16 shows the critical-error icon.
-                    MsgBox(.FileName & Chr(13) & "Le fichier n' existe pas ", 16, "ATTENTION")
+                    MsgBox(.FileName & Chr(13) & "Le fichier n' existe pas ", MsgBoxStyle.Critical, "ATTENTION")
                     .Dispose()
                     Exit Sub
                 End If
@@ -491,8 +490,8 @@ Public Class FeuilleMère
         ' The option is saved before the confirmation, so it is stored even when quitting is
         ' cancelled.
         SaveSetting(NomAssembly, "Option", "OCIA", CType(Me.OptionChargementInitialAutomatique, String))
-        ' Style 4 shows Yes and No buttons. Only No cancels the closing.
-        Dim Rep As MsgBoxResult = MsgBox("Voulez vous quitter " & Me.Text & " ?", 4, "CONFIRMATION")
+        ' Only No cancels the closing.
+        Dim Rep As MsgBoxResult = MsgBox("Voulez vous quitter " & Me.Text & " ?", MsgBoxStyle.YesNo, "CONFIRMATION")
         Select Case Rep
             Case MsgBoxResult.No
                 e.Cancel = True

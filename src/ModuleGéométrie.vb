@@ -1246,7 +1246,7 @@ Module ModuleGéométrie
         Drt2.u0 = 0
         Drt2.u1 = 1
         If DistPD(Point3, Drt1) = 0 Then
-            MsgBox("Les trois points sont allignés", 16, "ATTENTION")
+            MsgBox("Les trois points sont allignés", MsgBoxStyle.Critical, "ATTENTION")
         Else
             Drt3.u0 = 0 : Drt3.u1 = 1
             Drt4.u0 = 0 : Drt4.u1 = 1
