@@ -3,14 +3,6 @@ Imports System
 Partial Public Class FeuilleDessin
     Inherits System.Windows.Forms.Form
 
-#Region " Déclaration des Objets "
-    ''''''''''''''''''''''''''''''''''''''
-    '''' Initialisation des variables
-    ''''''''''''''''''''''''''''''''''''''
-    '' Variables préliminaires
-    '___ Variables de construction
-#End Region
-
 #Region "Définition des Cercles"
 
     ''' <summary>

@@ -6,10 +6,6 @@ Imports DESSIN.ModuleGéométrie
 Partial Public Class FeuilleDessin
     Inherits System.Windows.Forms.Form
 
-#Region "Déclarations"
-
-#End Region
-
 #Region "Routines des constructions"
 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''

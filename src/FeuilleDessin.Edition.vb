@@ -6,13 +6,6 @@ Imports System.Math
 Partial Public Class FeuilleDessin
     Inherits System.Windows.Forms.Form
 
-#Region " Code généré par le Concepteur Windows Form "
-
-
-#End Region
-
-    'base geometrique
-
 #Region "Edition"
 
     Private Sub Limiter()

@@ -11,19 +11,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class FeuilleDessin
 	Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
-
-#Region "Variables de coloriage "
-
-#End Region
-
-#Region " Sélection des points "
-
-#End Region
-
 #Region " Initialisations "
 	Private Sub FeuilleDessin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		' Espace is a Double, so comparing it with Nothing tests for zero. A width left unset

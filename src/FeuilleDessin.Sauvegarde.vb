@@ -1,10 +1,6 @@
 Partial Public Class FeuilleDessin
     Inherits System.Windows.Forms.Form
 
-#Region " Code généré par le Concepteur Windows Form "
-
-#End Region
-
 #Region " Sauvegarde et chargement "
 
     ''' <summary>
