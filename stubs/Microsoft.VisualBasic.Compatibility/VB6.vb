@@ -1,7 +1,7 @@
 ' Stand-in for the VB6 compatibility library (Microsoft.VisualBasic.Compatibility), which is not
 ' to be had here. It holds only the member DESSIN calls: GetPath.
 Namespace Microsoft.VisualBasic.Compatibility.VB6
-    Public Module Chemin
+    Public Module Support
         ''' <summary>
         ''' Folder of the running program, without a trailing separator.
         ''' </summary>
