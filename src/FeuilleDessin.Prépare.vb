@@ -26,9 +26,9 @@ Partial Public Class FeuilleDessin
                 ' is out of range.
                 BarreEtat.Panels(0).Text = " POINT : " & Me.MenuPoint.MenuItems(CInt(Méthode(MenuPoint)) - 1).Text
                 Select Case Méthode(MenuPoint)
-                    Case 1 'Implicite 
-                    Case 2 'Coordonnées Relative 
-                    Case 3 'Abscisse 
+                    Case 1 'Repérage
+                    Case 2 'Pointage
+                    Case 3 'X Y numériques
                         Me.TextBox1.Enabled = True
                         ' Only this method restores the default cursor; methods 4 and 5 keep the
                         ' cross.
@@ -50,7 +50,7 @@ Partial Public Class FeuilleDessin
                         ' Selecting the whole pre-filled value lets the next keystroke replace it.
                         TextBox1.Select(0, TextBox1.Text.Length)
 
-                    Case 4 'Ordonnée 
+                    Case 4 'X numérique + Click Y
                         Me.TextBox1.Enabled = True
                         If Point1.X = 0 Then
                             BarreEtat.Panels(0).Text = "Abscisse (X)"
@@ -62,7 +62,7 @@ Partial Public Class FeuilleDessin
                         End If
                         TextBox1.Focus()
                         TextBox1.Select(0, TextBox1.Text.Length)
-                    Case 5 '.....(chaîne)
+                    Case 5 'Click X + Y numérique
                         Me.TextBox1.Enabled = True
                         If Point1.Y = 0 Then ' Point1défini en premier ; point2=Point1
                             BarreEtat.Panels(0).Text = "Ordonnée (y)"
@@ -73,37 +73,37 @@ Partial Public Class FeuilleDessin
                         TextBox1.Focus()
                         TextBox1.Select(0, TextBox1.Text.Length)
 
-                    Case 6 'Intersection de courbe
-                    Case 7 'Intersection cercle 
-                    Case 8 'Intersection droite 
-                    Case 9 'Intersection ellipse 
-                    Case 10 'Milieu. 
-                    Case 11 'Projection 
-                    Case 12 'Symétrie 
+                    Case 6 'Sur une droite
+                    Case 7 'Sur un cercle
+                    Case 8 'Sur une ellipse
+                    Case 9 'Sur une courbe
+                    Case 10 'Intersection
+                    Case 11 'Centre de Cercle
+                    Case 12 'Milieu de droite
                 End Select
             Case "Droite" 'droite( L#Ix#Iy#Ia#Id#Id#Ir2#Ir2#Iè)
                 Me.PictureBox1.ContextMenu = MenuDroite
                 BarreEtat.Panels(0).Text = " DROITE : " & Me.MenuDroite.MenuItems(CInt(Méthode(MenuDroite)) - 1).Text
                 Select Case Méthode(MenuDroite)
-                    Case 1 'Implicite
-                    Case 2 'Coordonnées Relatives 
-                    Case 3 'Horizontale 
+                    Case 1 'Repérage
+                    Case 2 'Deux points
+                    Case 3 'Horizontale Y numérique
                         BarreEtat.Panels(0).Text = "Ordonnée (y)"
                         Me.TextBox1.Enabled = True
                         If Ordonnée > 0 Then TextBox1.Text = Caranum(Ordonnée) Else TextBox1.Text = ""
                         TextBox1.Focus()
                         TextBox1.Select(0, TextBox1.Text.Length)
-                    Case 4 '3 Points 
-                    Case 5 '3 Droites 
-                    Case 6 'verticale 
+                    Case 4 'Horizontale / Point
+                    Case 5 'Horizontale / Click
+                    Case 6 'Verticale X numérique
                         BarreEtat.Panels(0).Text = "Abscisse (X)"
                         Me.TextBox1.Enabled = True
                         If Abscisse > 0 Then TextBox1.Text = Caranum(Abscisse) Else TextBox1.Text = ""
                         TextBox1.Focus()
                         TextBox1.Select(0, TextBox1.Text.Length)
-                    Case 7
-                    Case 8 'Parallèle 
-                    Case 9 'Angle 
+                    Case 7 'Verticale / Point
+                    Case 8 'Verticale / Click
+                    Case 9 'Point/Angle
                         BarreEtat.Panels(0).Text = "Angle"
                         Me.TextBox1.Enabled = True
                         ' Angles are pre-filled when non-zero, so a negative last angle is
@@ -111,7 +111,7 @@ Partial Public Class FeuilleDessin
                         If Angle <> 0 Then TextBox1.Text = Caranum(Angle) Else TextBox1.Text = ""
                         TextBox1.Focus()
                         TextBox1.Select(0, TextBox1.Text.Length)
-                    Case 10 'Distance A une droite 
+                    Case 10 'Parallèle
                         ' The box is enabled only once the first pick is a line and the second
                         ' pick holds some entity. Until then it stays disabled from the reset.
                         ' Distance is pre-filled even when it is 0.
@@ -122,17 +122,17 @@ Partial Public Class FeuilleDessin
                             TextBox1.Focus()
                             TextBox1.Select(0, TextBox1.Text.Length)
                         End If
-                    Case 11 'Perpendiculaire (Rep1= O Rep2= O) 
-                    Case 12 'Médiatrice(p1#p2)
-                    Case 13 'Tangente 
-                    Case 14 'Médiane 
+                    Case 11 'Perpendiculaire
+                    Case 12 'Bissectrice
+                    Case 13 'Médiatrice
+                    Case 14 'Tangente
                 End Select
             Case "Cercle" 'rayon()Centre()Rep1# Rep2#(chaîne)#Ia#
                 Me.PictureBox1.ContextMenu = MenuCercle
                 BarreEtat.Panels(0).Text = " CERCLE : " & Me.MenuCercle.MenuItems(CInt(Méthode(MenuCercle)) - 1).Text
                 Select Case Méthode(MenuCercle)
-                    Case 1 'Implicite 
-                    Case 2 'Centre Rayon 
+                    Case 1 'Repérage
+                    Case 2 'Centre + Rayon
                         ' Both centre coordinates must be non-zero, so a centre lying on either
                         ' axis keeps the box disabled.
                         If Cercle1.Centre.X <> 0 And Cercle1.Centre.Y <> 0 Then
@@ -143,8 +143,8 @@ Partial Public Class FeuilleDessin
                             TextBox1.Select(0, TextBox1.Text.Length)
                         End If
 
-                    Case 3 'Centré
-                    Case 4 'Centre Point 
+                    Case 3 'Centre + Point
+                    Case 4 'Concentrique
                         If Point1.X <> 0 And Point1.Y <> 0 Then
                             BarreEtat.Panels(0).Text = "Rayon"
                             Me.TextBox1.Enabled = True
@@ -152,9 +152,9 @@ Partial Public Class FeuilleDessin
                             TextBox1.Focus()
                             TextBox1.Select(0, TextBox1.Text.Length)
                         End If
-                    Case 5 'Centré Point 
-                    Case 6 '......(Chaîne)
-                    Case 7 'Intersection de 2 droites 
+                    Case 5 '3 points
+                    Case 6 'Tangent Droite + Centre
+                    Case 7 'Tangent 2 Droites + Rayon
                         If Rep1.EntitéGéométrique = "Droite" And Rep2.EntitéGéométrique = "Droite" Then
                             BarreEtat.Panels(0).Text = "Rayon"
                             Me.TextBox1.Enabled = True
@@ -162,9 +162,9 @@ Partial Public Class FeuilleDessin
                             TextBox1.Focus()
                             TextBox1.Select(0, TextBox1.Text.Length)
                         End If
-                    Case 8 'Intersection de Cercle et Droite 
-                    Case 9 'Deux Cercles(C#R1#R2) 
-                    Case 10
+                    Case 8 'Tangent 3 Droites
+                    Case 9 'Tangent Cercle + Centre
+                    Case 10 'Tangent 2 Cercles + Rayon
                         If Rep1.EntitéGéométrique = "Cercle" And Rep2.EntitéGéométrique = "Cercle" Then
                             BarreEtat.Panels(0).Text = "Rayon"
                             Me.TextBox1.Enabled = True
@@ -172,14 +172,14 @@ Partial Public Class FeuilleDessin
                             TextBox1.Focus()
                             TextBox1.Select(0, TextBox1.Text.Length)
                         End If
-                    Case 11 'Intersection Deux ..(chaîne) 
+                    Case 11
                 End Select
             Case "Ellipse" '1Centre()Rep1#Rep2#Ia#..(chaîne)#chaine
                 Me.PictureBox1.ContextMenu = MenuEllipse
                 BarreEtat.Panels(0).Text = " ELLIPSE : " & Me.MenuEllipse.MenuItems(CInt(Méthode(MenuEllipse)) - 1).Text
                 Select Case Méthode(MenuEllipse)
-                    Case 1 'Implicite 
-                    Case 2 'Centre Rayon ou Angle 
+                    Case 1 'Repérage
+                    Case 2 'Axe Centre Angle Rayon
                         If Ellipse1.Centre.X <> 0 And Ellipse1.Centre.Y <> 0 Then
                             ' A Rapport of 0 means the second radius is not set yet, so the angle
                             ' is asked for first; otherwise the radius is asked for. Only a
@@ -198,7 +198,7 @@ Partial Public Class FeuilleDessin
                                 TextBox1.Select(0, TextBox1.Text.Length)
                             End If
                         End If
-                    Case 3 'Centré Rayon 
+                    Case 3 'Grand axe + Rayon
                         If Rep1.EntitéGéométrique = "Droite" Then
                             BarreEtat.Panels(0).Text = "Rayon"
                             Me.TextBox1.Enabled = True
@@ -206,7 +206,7 @@ Partial Public Class FeuilleDessin
                             TextBox1.Focus()
                             TextBox1.Select(0, TextBox1.Text.Length)
                         End If
-                    Case 4 'Centré Deux Points 
+                    Case 4 'Concentrique
                         ' The test here is strictly positive, so negative coordinates also keep
                         ' the box disabled.
                         If Point1.X > 0 And Point1.Y > 0 Then
@@ -221,13 +221,13 @@ Partial Public Class FeuilleDessin
                 Me.PictureBox1.ContextMenu = MenuCourbe
                 BarreEtat.Panels(0).Text = " COURBE : " & Me.MenuCourbe.MenuItems(CInt(Méthode(MenuCourbe)) - 1).Text
                 Select Case Méthode(MenuCourbe)
-                    Case 1 'Implicite 
-                    Case 2 'Lieu de points 
+                    Case 1 'Repérage
+                    Case 2 'Lieu de points
                         BarreEtat.Focus()
                         ' With 0 or 1 collected points, the method label written above stays.
                         If Lieu.Count > 1 Then BarreEtat.Panels(0).Text = " COURBE : lieu de " & Lieu.Count & " points"
 
-                    Case 3 'Parallèle 
+                    Case 3 'Parallèle
                         If Rep1.EntitéGéométrique = "Courbe" Then
                             BarreEtat.Panels(0).Text = "Distance"
                             Me.TextBox1.Enabled = True
