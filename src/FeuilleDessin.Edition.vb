@@ -90,8 +90,7 @@ Partial Public Class FeuilleDessin
                 ' cut lies between vertices 3 and 4. The kept tail is the cut point followed by
                 ' vertex 4 onward, or the kept head is vertices 1 to 3 followed by the cut point.
                 If Up <= uRep1 Then
-                    Dim NewP1 As Po1 = NewD.PointU(Up)
-                    C0.Ajouter(NewP1.Coor)
+                    C0.Ajouter(NewD.PointU(Up).Coor)
                     For N = Int(Up) + 2 To NewD.Longueur
                         C0.Ajouter(NewD.Indice(N))
                     Next
@@ -99,8 +98,7 @@ Partial Public Class FeuilleDessin
                     For N = 1 To Int(Up) + 1
                         C0.Ajouter(NewD.Indice(N))
                     Next
-                    Dim NewP1 As Po1 = NewD.PointU(Up)
-                    C0.Ajouter(NewP1.Coor)
+                    C0.Ajouter(NewD.PointU(Up).Coor)
                 End If
                 ' C0 is a new curve, so colour, width and style must be copied, or the trimmed
                 ' curve would lose them.

@@ -458,9 +458,7 @@ Module ModuleGéométrie
             End Get
             Set(ByVal Value As Single)
                 ' Police must already be set. The new font keeps its family, style and unit.
-                Dim NewFont As System.Drawing.Font
-                NewFont = New System.Drawing.Font(Police.FontFamily, Value, Police.Style, Police.Unit)
-                Police = NewFont
+                Police = New System.Drawing.Font(Police.FontFamily, Value, Police.Style, Police.Unit)
             End Set
         End Property
     End Structure
